@@ -1,0 +1,9 @@
+#!/usr/bin/env bash
+# Starts the stand-in servers, then the program. Each line given on standard input is scanned as a barcode.
+set -eu
+root=$(cd "$(dirname "$0")" && pwd)
+export MONO_IOMAP=all
+"$root/stubs/start-servers.sh"
+mkdir -p /tmp/renvetec
+cd "$root/003_RenveTec/src/bin/Debug"
+exec mono RenveTec.exe
