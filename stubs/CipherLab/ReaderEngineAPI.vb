@@ -1,0 +1,58 @@
+' Stand-in for CipherLab's Reader SDK (ReaderEngineAPI) for Windows CE. After InitReader the reader
+' engine is on: each barcode read (a line of standard input, or StandInScanInput.Submit) is kept and
+' announced as on the device, by the window message registered as "WM_DECODEDATA" (coredll
+' RegisterWindowMessage, stubs/native) with WParam 7, posted to every MessageWindow. GetDecodeData then
+' writes the kept barcode into the caller's buffer string and returns its length.
+Imports System.Runtime.InteropServices
+Imports Microsoft.WindowsCE.Forms
+
+Namespace Reader
+
+    Public NotInheritable Class ReaderEngineAPI
+        Private Const DecodeDataReady As Integer = 7
+        Private Shared ReadOnly s_data As New Queue(Of String)
+        Private Shared s_input As StandInScanInput
+        Private Shared s_message As Integer
+
+        <DllImport("coredll.dll", CharSet:=CharSet.Auto)>
+        Private Shared Function RegisterWindowMessage(lpString As String) As UInteger
+        End Function
+
+        Private Sub New()
+        End Sub
+
+        ''' <summary>Turns the reader engine on; call on the UI thread.</summary>
+        Public Shared Function InitReader() As Boolean
+            If s_input Is Nothing Then
+                s_message = CInt(RegisterWindowMessage("WM_DECODEDATA"))
+                s_input = New StandInScanInput(AddressOf Read)
+                s_input.Enabled = True
+            End If
+            Return True
+        End Function
+
+        ''' <summary>
+        ''' Writes the oldest unread barcode over the start of data (at most length characters; the
+        ''' rest of the buffer stays as it was) and returns the number of characters written.
+        ''' </summary>
+        Public Shared Function GetDecodeData(ByRef data As String, length As Integer) As Integer
+            Dim barcode As String
+            SyncLock s_data
+                If s_data.Count = 0 Then Return 0
+                barcode = s_data.Dequeue()
+            End SyncLock
+            If data Is Nothing Then data = ""
+            If barcode.Length > length Then barcode = barcode.Substring(0, length)
+            data = barcode & If(data.Length > barcode.Length, data.Substring(barcode.Length), "")
+            Return barcode.Length
+        End Function
+
+        Private Shared Sub Read(barcode As String)
+            SyncLock s_data
+                s_data.Enqueue(barcode)
+            End SyncLock
+            MessageWindow.PostToAll(s_message, New IntPtr(DecodeDataReady), IntPtr.Zero)
+        End Sub
+    End Class
+
+End Namespace

@@ -1,0 +1,42 @@
+/* Stand-in for coredll.dll of Windows CE: only RegisterWindowMessage, which the program and the
+ * CipherLab stand-in call. As on Windows, one name (compared without case) always yields the same
+ * message id, and ids are handed out from 0xC000 up. Built by stubs/CipherLab/Reader.vbproj. */
+#include <stdint.h>
+#include <stdlib.h>
+#include <string.h>
+#include <strings.h>
+#include <pthread.h>
+
+static char **names;
+static unsigned count;
+static pthread_mutex_t lock = PTHREAD_MUTEX_INITIALIZER;
+
+static unsigned register_utf8(const char *name)
+{
+    unsigned i, id = 0;
+    if (!name || !*name) return 0;
+    pthread_mutex_lock(&lock);
+    for (i = 0; i < count && !id; i++)
+        if (strcasecmp(names[i], name) == 0) id = 0xC000 + i;
+    if (!id && count < 0x4000) {
+        char **grown = realloc(names, (count + 1) * sizeof *names);
+        if (grown) { names = grown; names[count] = strdup(name); id = 0xC000 + count++; }
+    }
+    pthread_mutex_unlock(&lock);
+    return id;
+}
+
+/* Mono passes CharSet.Auto and Ansi strings as UTF-8. */
+unsigned RegisterWindowMessage(const char *name) { return register_utf8(name); }
+unsigned RegisterWindowMessageA(const char *name) { return register_utf8(name); }
+
+/* CharSet.Unicode: UTF-16; message names are ASCII, other characters are kept as '?'. */
+unsigned RegisterWindowMessageW(const uint16_t *name)
+{
+    char buf[256];
+    unsigned i;
+    if (!name) return 0;
+    for (i = 0; name[i] && i < sizeof buf - 1; i++) buf[i] = name[i] < 0x80 ? (char)name[i] : '?';
+    buf[i] = 0;
+    return register_utf8(buf);
+}
