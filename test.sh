@@ -4,7 +4,7 @@ set -eu
 root=$(cd "$(dirname "$0")" && pwd)
 cd "$root"
 export MONO_IOMAP=all
-dotnet build RenveTec.sln -v q -nologo
+dotnet build RenveTec.slnx -v q -nologo
 export RENVETEC_DATA=$root/.data/test
 stubs/stop-servers.sh
 stubs/start-servers.sh --fresh
