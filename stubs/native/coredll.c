@@ -1,5 +1,5 @@
-/* Stand-in for coredll.dll of Windows CE: only RegisterWindowMessage, which the program and the
- * CipherLab stand-in call. As on Windows, one name (compared without case) always yields the same
+/* Stand-in for coredll.dll of Windows CE: RegisterWindowMessage, which the program and the
+ * CipherLab stand-in call, and SetLocalTime (clsSQLServer.SetDeviceTime). As on Windows, one name (compared without case) always yields the same
  * message id, and ids are handed out from 0xC000 up. Built by stubs/CipherLab/Reader.vbproj. */
 #include <stdint.h>
 #include <stdlib.h>
@@ -40,3 +40,24 @@ unsigned RegisterWindowMessageW(const uint16_t *name)
     buf[i] = 0;
     return register_utf8(buf);
 }
+
+/* SetLocalTime: the device clock. This machine's clock is never changed: the device's time is kept as an
+ * offset from it. */
+#include <time.h>
+typedef struct { uint16_t wYear, wMonth, wDayOfWeek, wDay, wHour, wMinute, wSecond, wMilliseconds; } SYSTEMTIME;
+static volatile time_t clock_offset;
+
+int SetLocalTime(const SYSTEMTIME *st)
+{
+    struct tm t;
+    time_t wanted;
+    if (!st || st->wMonth < 1 || st->wMonth > 12 || st->wDay < 1 || st->wDay > 31) return 0;
+    memset(&t, 0, sizeof t);
+    t.tm_year = st->wYear - 1900; t.tm_mon = st->wMonth - 1; t.tm_mday = st->wDay;
+    t.tm_hour = st->wHour; t.tm_min = st->wMinute; t.tm_sec = st->wSecond; t.tm_isdst = -1;
+    wanted = mktime(&t);
+    if (wanted == (time_t)-1) return 0;
+    clock_offset = wanted - time(NULL);
+    return 1;
+}
+
