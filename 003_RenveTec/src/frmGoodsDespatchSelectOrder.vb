@@ -118,7 +118,7 @@ Public Class frmGoodsDespatchSelectOrder
                 strSelectedCustomer = dgStock(intSelectedRow, 1)
                 lngSelectedCustomerID = GetCustomerIDFromOrderID(lngSelectedOrderID)
                 Dim strCustomerPriceLevel As Object
-                strCustomerPriceLevel = GetCustomerRetailPriceLevelFromCustomerID(lngSelectedCustomerID)
+                strCustomerPriceLevel = GetCompanyIDPriceLevel(lngSelectedCustomerID)
                 strSelectedNote = dgStock(intSelectedRow, 2)
 
                 ' Check if order locked

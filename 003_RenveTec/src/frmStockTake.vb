@@ -1326,8 +1326,8 @@ Public Class frmStockTake
                                 ' serial. Example: last five 01250 give the weight field 001250,
                                 ' which is 12.50. No duplicate check runs, and the growing counter
                                 ' makes every read a new string.
-                                If Left(UCase(strCode), 2) = "MD" Then
-                                    strCode = "019999999999999931020" & Right(strCode, 5) & "13" & Format(Now, "yyMMdd") & "21" & CStr(m_intCounter)
+                                If Strings.Left(UCase(strCode), 2) = "MD" Then
+                                    strCode = "019999999999999931020" & Strings.Right(strCode, 5) & "13" & Format(Now, "yyMMdd") & "21" & CStr(m_intCounter)
                                     If ProcessProduct(strCode, 1) = True Then InsertScanRecord(strCode, cmbLocations.SelectedValue, 1)
 
                                     ' The counter is seeded from the clock when the form is

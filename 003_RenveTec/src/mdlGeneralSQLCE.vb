@@ -169,6 +169,8 @@ Module mdlGeneralSQLCE
                 File.Delete(strNameAndPath)
             End If
 
+            ' The engine does not create the folder (the CE default \My Documents always exists).
+            Directory.CreateDirectory(Path.GetDirectoryName(strNameAndPath))
             sceEngine = New SqlCeEngine(strConnectionStringCE)
             sceEngine.CreateDatabase()
 

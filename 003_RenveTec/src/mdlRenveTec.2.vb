@@ -2,8 +2,6 @@ Imports System.Data.SqlClient
 Imports System.Data.SqlServerCe
 
 Partial Module mdlRenveTec
-    Public Const intSubmitSQLRecordCount As Int32 = 50
-    Public Const intmSecWSDelay As Int32 = 10
 
 #Region "Download"
     Public Sub DownloadProductsWS_1()

@@ -607,13 +607,11 @@ Partial Module mdlRenveTec
 
     Public Sub SetGridDefaultRowHeight(ByVal dg As DataGrid, ByVal cy As Integer)
 
-        Dim objFI As FieldInfo
-        Dim objParams As Object()
-        objParams = Nothing
-
-        objFI = dg.GetType().GetField("m_cyRow", BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static)
-        objFI.SetValue(dg, cy)
-        dg.GetType().GetMethod("_DataRebind", BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static).Invoke(dg, objParams)
+        ' The desktop DataGrid's row height is PreferredRowHeight, on the grid and on each table style.
+        dg.PreferredRowHeight = cy
+        For Each tsStyle As DataGridTableStyle In dg.TableStyles
+            tsStyle.PreferredRowHeight = cy
+        Next
 
     End Sub
 
@@ -621,7 +619,9 @@ Partial Module mdlRenveTec
 
         Dim rowList As New ArrayList()
         Dim row As New Object()
-        rowList = CType(dg.GetType().GetField("m_rlrow", BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static).GetValue(dg), ArrayList)
+        Dim fiRows As FieldInfo = dg.GetType().GetField("m_rlrow", BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static)
+        If fiRows Is Nothing Then Exit Sub ' the desktop DataGrid has no per-row height
+        rowList = CType(fiRows.GetValue(dg), ArrayList)
 
         row = rowList.Item(nRow)
         row.GetType().GetField("m_cy", BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static).SetValue(row, cy)
