@@ -2,7 +2,7 @@
 # Starts the stand-in servers, then the program. Each line given on standard input is scanned as a barcode.
 set -eu
 root=$(cd "$(dirname "$0")" && pwd)
-export MONO_IOMAP=all
+export MONO_IOMAP=all LANG=en_AU.UTF-8
 "$root/stubs/start-servers.sh"
 mkdir -p /tmp/renvetec
 cd "$root/003_RenveTec/src/bin/Debug"

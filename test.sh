@@ -3,7 +3,7 @@
 set -eu
 root=$(cd "$(dirname "$0")" && pwd)
 cd "$root"
-export MONO_IOMAP=all
+export MONO_IOMAP=all LANG=en_AU.UTF-8
 dotnet build RenveTec.slnx -v q -nologo
 export RENVETEC_DATA=$root/.data/test
 stubs/stop-servers.sh
