@@ -17,6 +17,14 @@ Public Module TestSupport
         Using New DialogAnswerer()
             mdlRenveTec.GetConfigurationData()
         End Using
+        ' Stand-in servers started on other ports (RENVETEC_SQL_PORT, RENVETEC_WS_PORT, as stubs/start-servers.sh takes them).
+        Dim sqlPort As String = Environment.GetEnvironmentVariable("RENVETEC_SQL_PORT")
+        Dim wsPort As String = Environment.GetEnvironmentVariable("RENVETEC_WS_PORT")
+        If sqlPort IsNot Nothing Then
+            mdlRenveTec.strConnectionStringSQL_IXRORIO = mdlRenveTec.strConnectionStringSQL_IXRORIO.Replace(",14330", "," & sqlPort)
+            mdlRenveTec.strConnectionStringSQL_SMS = mdlRenveTec.strConnectionStringSQL_SMS.Replace(",14330", "," & sqlPort)
+        End If
+        If wsPort IsNot Nothing Then mdlRenveTec.strIXRORIOWebServicesURL = mdlRenveTec.strIXRORIOWebServicesURL.Replace(":8916", ":" & wsPort)
     End Sub
 
     ''' <summary>Loads the config, then points the local database at a new temp file and creates it with CreateDatabase.</summary>
