@@ -726,10 +726,10 @@ Partial Module mdlRenveTec
             If data.Tables(0).Rows.Count > 0 Then
                 result = mdlMSA.MSAGradeBasedOnValues(data.Tables(0).Rows(0).Item("fldMSABreedPerc"), _
                                               IIf(data.Tables(0).Rows(0).Item("fldMSASexMale") = True, "M", "F"), _
-                                              data.Tables(0).Rows(0).Item("fldMSAHGPStatus"), _
-                                              data.Tables(0).Rows(0).Item("fldMSAMilkFedVealer"), _
-                                              data.Tables(0).Rows(0).Item("fldMSASaleyard"), _
-                                              data.Tables(0).Rows(0).Item("fldMSARinseFlush"), _
+                                              IIf(data.Tables(0).Rows(0).Item("fldMSAHGPStatus"), "Y", "N"), _
+                                              IIf(data.Tables(0).Rows(0).Item("fldMSAMilkFedVealer"), "Y", "N"), _
+                                              IIf(data.Tables(0).Rows(0).Item("fldMSASaleyard"), "Y", "N"), _
+                                              IIf(data.Tables(0).Rows(0).Item("fldMSARinseFlush"), "Y", "N"), _
                                               data.Tables(0).Rows(0).Item("fldKillWeight"), _
                                               data.Tables(0).Rows(0).Item("fldMSAHungMethod"), _
                                               data.Tables(0).Rows(0).Item("fldMSAHumpHeight"), _
