@@ -166,6 +166,7 @@ Public Class frmCheckDelivery
             Else
                 lblMSG.Text = "Select Supplier, then press upload."
                 Populate_cmbSupplier(cnCE)
+                RefreshDataGrid()
             End If
 
         Catch ex As Exception

@@ -36,6 +36,7 @@ Private WithEvents m_sdScanner As ScannerDevice
             Else
                 lblMSG.Text = "Select Supplier, then press upload."
                 Populate_cmbSupplier(SQLCECon)
+                RefreshDataGrid()
             End If
 
         Catch ex As Exception
