@@ -342,7 +342,7 @@ Partial Public Class frmOrderPickCustomer
                 ' The weight box is ignored on manual entry, and CInt rounds a decimal quantity to
                 ' the nearest even number, e.g. "2.5" gives 2.
                 If blnCheckProductCodeEntry = True And IsNumeric(txtProductCount.Text) = True Then
-                    UpdateDatabaseQTYOnly(txtProductCode.Text, CInt(txtProductCount.Text))
+                    UpdateDatabaseQTYOnly(GetProductBarcodeByProductCode(txtProductCode.Text), CInt(txtProductCount.Text))
                     txtProductCode.Text = "Product Code"
                     txtProductWeight.Text = "Weight"
                     txtProductCount.Text = "Qty"

@@ -182,6 +182,7 @@ Partial Module mdlRenveTec
         lngGoodsDespatchID = InsertNewGoodsDespatch(lngSelectedOrderID.ToString, _
           strSelectedCustomer, strSelectedNote, intCurrentOperator)
         For intCounter = 0 To objTmpDataSet.Tables(0).Rows.Count - 1
+          strSQL = ""
           If objTmpDataSet.Tables(0).Rows(intCounter).Item("fldProductWeightBase") = True Then
             If objTmpDataSet.Tables(0).Rows(intCounter).Item("fldWeight") > 0 Then
               If CType(objTmpDataSet.Tables(0).Rows(intCounter).Item("fldPicked"), Single) = CType(objTmpDataSet.Tables(0).Rows(intCounter).Item("fldQty"), Single) Then
