@@ -5,7 +5,7 @@ root=$(cd "$(dirname "$0")" && pwd)
 cd "$root"
 export MONO_IOMAP=all LANG=en_AU.UTF-8
 dotnet build RenveTec.slnx -v q -nologo
-export RENVETEC_DATA=$root/.data/test
+export RENVETEC_DATA=${RENVETEC_DATA:-$root/.data/test}
 stubs/stop-servers.sh
 stubs/start-servers.sh --fresh
 trap stubs/stop-servers.sh EXIT

@@ -26,10 +26,7 @@ Public Class clsSQLServer
     Private Shared Function SelectSQL(ByVal strConnection As String, ByVal strSQL As String, ByVal ParamArray objParams() As Object) As DataSet
         Dim ds As New DataSet
         Using cn As New SqlConnection(strConnection)
-            Using cmd As New SqlCommand(strSQL, cn)
-                For i As Integer = 0 To objParams.Length - 1 Step 2
-                    cmd.Parameters.AddWithValue(CStr(objParams(i)), objParams(i + 1))
-                Next
+            Using cmd As SqlCommand = ServerCommand(cn, strSQL, objParams)
                 Using da As New SqlDataAdapter(cmd)
                     da.Fill(ds)
                 End Using
@@ -39,13 +36,21 @@ Public Class clsSQLServer
     End Function
 
     ''' <summary>
+    ''' A command on a server connection. objParams holds pairs of parameter name and value.
+    ''' </summary>
+    Private Shared Function ServerCommand(ByVal cn As SqlConnection, ByVal strSQL As String, ByVal ParamArray objParams() As Object) As SqlCommand
+        Dim cmd As New SqlCommand(strSQL, cn)
+        For i As Integer = 0 To objParams.Length - 1 Step 2
+            cmd.Parameters.AddWithValue(CStr(objParams(i)), objParams(i + 1))
+        Next
+        Return cmd
+    End Function
+
+    ''' <summary>
     ''' Runs strSQL on an open server connection and returns the first value, if any.
     ''' </summary>
     Private Shared Function Execute(ByVal cn As SqlConnection, ByVal strSQL As String, ByVal ParamArray objParams() As Object) As Object
-        Using cmd As New SqlCommand(strSQL, cn)
-            For i As Integer = 0 To objParams.Length - 1 Step 2
-                cmd.Parameters.AddWithValue(CStr(objParams(i)), objParams(i + 1))
-            Next
+        Using cmd As SqlCommand = ServerCommand(cn, strSQL, objParams)
             Return cmd.ExecuteScalar()
         End Using
     End Function

@@ -95,8 +95,9 @@ Public Class frmOrderDetails
     Private Sub ProcessData(ByVal strBarcodeEAN128 As String)
         Dim intQty As Integer = 1
         Dim strProductCode As String = ExtractProductCode(strBarcodeEAN128)
+        Dim strDescription As String = GetProductDescription(strProductCode)
 
-        If GetProductDescription(strProductCode) = "" Then
+        If strDescription = "" Then
             lblMsg.Text = strProductCode + " does not exist!"
             MsgBox(strProductCode + " does not exist!", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "Barcode Error")
             Exit Sub
@@ -112,7 +113,7 @@ Public Class frmOrderDetails
             intQty = intQTYEntered
         End If
         If ProcessOrder(strBarcodeEAN128, intQty, lngCurrentOrderID) = True Then
-            lblMsg.Text = CheckBarcodeFrame(GetProductDescription(strProductCode)) + " added"
+            lblMsg.Text = CheckBarcodeFrame(strDescription) + " added"
         End If
         Call RefreshDataGrid()
     End Sub
@@ -138,8 +139,6 @@ Public Class frmOrderDetails
     Private Sub btnProductSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnProductSearch.Click
         Try
             Dim frm As New frmProductSearch
-            strSelectProductCode = ""
-            strSelectProductDescription = ""
             frm.ShowDialog()
             If strSelectProductCode <> "" Then
                 txtProductCode.Text = strSelectProductCode

@@ -27,10 +27,8 @@ Namespace Intermec.DataCollection
         Public Event BarcodeRead(sender As Object, bre As BarcodeReadEventArgs)
 
         Private ReadOnly m_input As StandInScanInput
-        Private ReadOnly m_device As String
 
         Public Sub New(device As String)
-            m_device = device
             m_input = New StandInScanInput(AddressOf Read)
         End Sub
 

@@ -94,12 +94,10 @@ Namespace Symbol.Barcode2
     Public Class Barcode2
         Public Event OnScan(scancollection As ScanDataCollection)
 
-        Private ReadOnly m_device As Device
         Private ReadOnly m_input As StandInScanInput
         Private m_enabled As Boolean
 
         Public Sub New(device As Device)
-            m_device = device
             m_input = New StandInScanInput(AddressOf Read)
         End Sub
 

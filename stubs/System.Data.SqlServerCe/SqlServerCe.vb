@@ -26,8 +26,6 @@ Namespace System.Data.SqlServerCe
         Shared Sub New()
             SqlFunctions.Register()
         End Sub
-        Public Sub New()
-        End Sub
         Public Sub New(connectionString As String)
             _connStr = connectionString
         End Sub
@@ -344,11 +342,6 @@ Namespace System.Data.SqlServerCe
         Public Overloads Function Add(parameterName As String, type As SqlDbType) As SqlCeParameter
             Return Add(New SqlCeParameter(parameterName, type))
         End Function
-        Public Overloads Function Add(parameterName As String, type As SqlDbType, size As Integer) As SqlCeParameter
-            Dim p = Add(New SqlCeParameter(parameterName, type))
-            p.Size = size
-            Return p
-        End Function
         Public Function AddWithValue(parameterName As String, value As Object) As SqlCeParameter
             Return Add(New SqlCeParameter(parameterName, value))
         End Function
@@ -456,11 +449,6 @@ Namespace System.Data.SqlServerCe
         Private _tx As SqlCeTransaction
         Private ReadOnly _params As New SqlCeParameterCollection()
 
-        Public Sub New()
-        End Sub
-        Public Sub New(commandText As String)
-            Me.CommandText = commandText
-        End Sub
         Public Sub New(commandText As String, connection As SqlCeConnection)
             Me.CommandText = commandText
             _conn = connection
@@ -824,16 +812,11 @@ Namespace System.Data.SqlServerCe
     Public NotInheritable Class SqlCeDataAdapter
         Inherits DbDataAdapter
 
-        Public Sub New()
-        End Sub
         Public Sub New(selectCommand As SqlCeCommand)
             Me.SelectCommand = selectCommand
         End Sub
         Public Sub New(selectCommandText As String, selectConnection As SqlCeConnection)
             Me.SelectCommand = New SqlCeCommand(selectCommandText, selectConnection)
-        End Sub
-        Public Sub New(selectCommandText As String, selectConnectionString As String)
-            Me.SelectCommand = New SqlCeCommand(selectCommandText, New SqlCeConnection(selectConnectionString))
         End Sub
 
         Public Shadows Property SelectCommand As SqlCeCommand
@@ -851,8 +834,6 @@ Namespace System.Data.SqlServerCe
 
         Public Property LocalConnectionString As String = ""
 
-        Public Sub New()
-        End Sub
         Public Sub New(connectionString As String)
             LocalConnectionString = connectionString
         End Sub
@@ -880,15 +861,6 @@ Namespace System.Data.SqlServerCe
 
         Public Property InternetUrl As String = ""
         Public Property LocalConnectionString As String = ""
-        Public Property InternetLogin As String = ""
-        Public Property InternetPassword As String = ""
-
-        Public Sub New()
-        End Sub
-        Public Sub New(internetUrl As String, localConnectionString As String)
-            Me.InternetUrl = internetUrl
-            Me.LocalConnectionString = localConnectionString
-        End Sub
 
         ''' <summary>Remote Data Access needs the SQL Server CE Server Agent (sscesa20.dll), which does not exist here.</summary>
         Public Sub SubmitSql(sqlString As String, oleDBConnectionString As String)

@@ -36,16 +36,6 @@ Public Class IXRORIOWebServices
         RunBatch(SMS, strSQL)
         Return True
     End Function
-    <WebMethod()> Public Function GetDataSet2(ByVal strSQL As String) As DataSet
-        Dim ds As New DataSet("NewDataSet")
-        ds.Tables.Add(Query(IX, strSQL))
-        Return ds
-    End Function
-    <WebMethod()> Public Function GetDataSetSMS(ByVal strSQL As String) As DataSet
-        Dim ds As New DataSet("NewDataSet")
-        ds.Tables.Add(Query(SMS, strSQL))
-        Return ds
-    End Function
 
     ' ---- carcasses, lots and MSA grading ----
     <WebMethod()> Public Function CheckCarcassExists(ByVal lngKillNumber As Long) As Boolean

@@ -2,7 +2,6 @@
 ' Pallets, each through the screen the main menu opens, checked on the local and server rows.
 ' Server rows these tests add use ids 94xxx and are removed afterwards.
 Imports System.Linq
-Imports System.Data.SqlClient
 Imports RenveTec
 
 Public Class LogonPalletCarcassJobTests
@@ -78,10 +77,10 @@ Public Class LogonPalletCarcassJobTests
         Dim f As frmCarcassStock = Nothing
         Try
             For Each k As Integer In {94101, 94102, 94103}
-                ServerExec("INSERT INTO [KILL] (fldKillNumber, fldKillDate, fldKillWeight) VALUES (@p0, @p1, @p2)", k, New DateTime(2024, 6, 4), 250.5)
+                TestSupport.ServerExec("IXRORIO", "INSERT INTO [KILL] (fldKillNumber, fldKillDate, fldKillWeight) VALUES (@p0, @p1, @p2)", k, New DateTime(2024, 6, 4), 250.5)
             Next
-            ServerExec("INSERT INTO BONINGENTRY (fldOperatorCode, fldBoningEntryBodyNumber, fldBoningEntryWeight, fldBoningEntrySize) VALUES (2, '94102', 250.5, 1)")
-            ServerExec("INSERT INTO DELIVERYITEMS (fldDeliveryID, fldKillNumber) VALUES (94103, 94103)")
+            TestSupport.ServerExec("IXRORIO", "INSERT INTO BONINGENTRY (fldOperatorCode, fldBoningEntryBodyNumber, fldBoningEntryWeight, fldBoningEntrySize) VALUES (2, '94102', 250.5, 1)")
+            TestSupport.ServerExec("IXRORIO", "INSERT INTO DELIVERYITEMS (fldDeliveryID, fldKillNumber) VALUES (94103, 94103)")
             Using d As New DialogAnswerer()
                 f = TestSupport.ShowForm(New frmCarcassStock())
                 Assert.Empty(d.Texts)
@@ -92,9 +91,9 @@ Public Class LogonPalletCarcassJobTests
             Assert.DoesNotContain(94103L, kills)
         Finally
             TestSupport.CloseForm(f)
-            ServerExec("DELETE FROM DELIVERYITEMS WHERE fldKillNumber = 94103")
-            ServerExec("DELETE FROM BONINGENTRY WHERE fldBoningEntryBodyNumber = '94102'")
-            ServerExec("DELETE FROM [KILL] WHERE fldKillNumber BETWEEN 94101 AND 94103")
+            TestSupport.ServerExec("IXRORIO", "DELETE FROM DELIVERYITEMS WHERE fldKillNumber = 94103")
+            TestSupport.ServerExec("IXRORIO", "DELETE FROM BONINGENTRY WHERE fldBoningEntryBodyNumber = '94102'")
+            TestSupport.ServerExec("IXRORIO", "DELETE FROM [KILL] WHERE fldKillNumber BETWEEN 94101 AND 94103")
         End Try
     End Sub
 
@@ -110,7 +109,7 @@ Public Class LogonPalletCarcassJobTests
         Dim f As frmPallet = Nothing
         Dim pallet As Long = 0
         Try
-            ServerExec("INSERT INTO [TRANSACTION] (fldTransactionID, fldProductCode, fldTransactionNetWeight, fldTransactionPieces) VALUES (94201, '1002', 9.60, 3), (94202, '1004', 15.25, 2), (94203, '1001', 12.40, 4)")
+            TestSupport.ServerExec("IXRORIO", "INSERT INTO [TRANSACTION] (fldTransactionID, fldProductCode, fldTransactionNetWeight, fldTransactionPieces) VALUES (94201, '1002', 9.60, 3), (94202, '1004', 15.25, 2), (94203, '1001', 12.40, 4)")
             clsSQLServer.DownloadProducts_SQL()
             f = TestSupport.ShowForm(New frmPallet())
             Using New DialogAnswerer(DialogResult.Yes)
@@ -163,9 +162,9 @@ Public Class LogonPalletCarcassJobTests
             Assert.Empty(LocalPalletSerials())
         Finally
             TestSupport.CloseForm(f)
-            ServerExec("DELETE FROM PalletDetails WHERE fldTransactionID BETWEEN 94201 AND 94203")
-            ServerExec("DELETE FROM PALLET WHERE fldPalletID = @p0", pallet)
-            ServerExec("DELETE FROM [TRANSACTION] WHERE fldTransactionID BETWEEN 94201 AND 94203")
+            TestSupport.ServerExec("IXRORIO", "DELETE FROM PalletDetails WHERE fldTransactionID BETWEEN 94201 AND 94203")
+            TestSupport.ServerExec("IXRORIO", "DELETE FROM PALLET WHERE fldPalletID = @p0", pallet)
+            TestSupport.ServerExec("IXRORIO", "DELETE FROM [TRANSACTION] WHERE fldTransactionID BETWEEN 94201 AND 94203")
         End Try
     End Sub
 
@@ -180,7 +179,7 @@ Public Class LogonPalletCarcassJobTests
         TestSupport.ResetScanner()
         Dim f As frmCarcassEntry = Nothing
         Try
-            ServerExec("INSERT INTO [KILL] (fldKillNumber, fldKillDate, fldKillWeight) VALUES (94301, @p0, 250.5), (94302, @p0, 262)", New DateTime(2024, 6, 4))
+            TestSupport.ServerExec("IXRORIO", "INSERT INTO [KILL] (fldKillNumber, fldKillDate, fldKillWeight) VALUES (94301, @p0, 250.5), (94302, @p0, 262)", New DateTime(2024, 6, 4))
             f = TestSupport.ShowForm(New frmCarcassEntry())
             Using New DialogAnswerer(DialogResult.Yes)
                 TestSupport.Click(f.btnStart)
@@ -212,8 +211,8 @@ Public Class LogonPalletCarcassJobTests
             Assert.Empty(TestSupport.LocalRows("SELECT * FROM CarcassEntry").Rows)
         Finally
             TestSupport.CloseForm(f)
-            ServerExec("DELETE FROM BONINGENTRY WHERE fldBoningEntryBodyNumber IN ('94301', '94302', '94303')")
-            ServerExec("DELETE FROM [KILL] WHERE fldKillNumber IN (94301, 94302)")
+            TestSupport.ServerExec("IXRORIO", "DELETE FROM BONINGENTRY WHERE fldBoningEntryBodyNumber IN ('94301', '94302', '94303')")
+            TestSupport.ServerExec("IXRORIO", "DELETE FROM [KILL] WHERE fldKillNumber IN (94301, 94302)")
         End Try
     End Sub
 
@@ -222,7 +221,7 @@ Public Class LogonPalletCarcassJobTests
         TestSupport.LoadProgramConfig()
         Dim f As frmPalletUpdate = Nothing
         Try
-            ServerExec("INSERT INTO PALLET (fldPalletID, fldProductCode, fldPalletBayCode) VALUES (94401, '1001', 'A1')")
+            TestSupport.ServerExec("IXRORIO", "INSERT INTO PALLET (fldPalletID, fldProductCode, fldPalletBayCode) VALUES (94401, '1001', 'A1')")
             f = TestSupport.ShowForm(New frmPalletUpdate())
             f.txtPalletNo.Text = "94499"
             Using d As New DialogAnswerer()
@@ -238,7 +237,7 @@ Public Class LogonPalletCarcassJobTests
             Assert.Equal("B'7", TestSupport.ServerRows("IXRORIO", "SELECT fldPalletBayCode FROM PALLET WHERE fldPalletID = 94401").Rows(0)(0))
         Finally
             TestSupport.CloseForm(f)
-            ServerExec("DELETE FROM PALLET WHERE fldPalletID = 94401")
+            TestSupport.ServerExec("IXRORIO", "DELETE FROM PALLET WHERE fldPalletID = 94401")
         End Try
     End Sub
 
@@ -250,16 +249,5 @@ Public Class LogonPalletCarcassJobTests
         Dim r As DataRow = TestSupport.ServerRows("IXRORIO", "SELECT fldPalletQuantity, fldPalletWeight FROM PALLET WHERE fldPalletID = @p0", pallet).Rows(0)
         Assert.Equal(quantity, CDec(r(0)))
         Assert.Equal(weight, CDec(r(1)))
-    End Sub
-
-    ''' <summary>Runs a statement on the IXRORIO stand-in server; parameters are @p0, @p1, ...</summary>
-    Friend Shared Sub ServerExec(sql As String, ParamArray values() As Object)
-        Using cn As New SqlConnection(mdlRenveTec.strConnectionStringSQL_IXRORIO), cmd As New SqlCommand(sql, cn)
-            For i As Integer = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, values(i))
-            Next
-            cn.Open()
-            cmd.ExecuteNonQuery()
-        End Using
     End Sub
 End Class

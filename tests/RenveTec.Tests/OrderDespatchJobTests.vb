@@ -309,8 +309,4 @@ Public Class OrderDespatchJobTests
                                       "WHERE fldSubOperationTransactionID BETWEEN @p0 AND @p1 ORDER BY fldSubOperationTransactionID", first, last).Rows.Cast(Of DataRow)().
             Select(Function(r) String.Join(" ", {r(0), r(1), CDec(r(2)).ToString("0.##"), CBool(r(3))})).ToArray()
     End Function
-
-    Private Shared Sub ServerExec(catalog As String, sql As String, ParamArray values() As Object)
-        TestSupport.ServerRows(catalog, sql, values)
-    End Sub
 End Class

@@ -81,15 +81,10 @@ Public Module TestSupport
         End Using
     End Function
 
-    ''' <summary>Rows of a query on a server catalog file ($RENVETEC_DATA/&lt;catalog&gt;.sdf) read directly.</summary>
-    Public Function CatalogFileRows(catalog As String, sql As String) As DataTable
-        Dim dir As String = If(Environment.GetEnvironmentVariable("RENVETEC_DATA"), "/work/main/.data")
-        Using cn As New SqlCeConnection("data source=" & IO.Path.Combine(dir, catalog & ".sdf")), a As New SqlCeDataAdapter(sql, cn)
-            Dim dt As New DataTable()
-            a.Fill(dt)
-            Return dt
-        End Using
-    End Function
+    ''' <summary>Runs a statement on a stand-in SQL Server catalog (IXRORIO or SMS); parameters are @p0, @p1, ...</summary>
+    Public Sub ServerExec(catalog As String, sql As String, ParamArray values() As Object)
+        ServerRows(catalog, sql, values)
+    End Sub
 
     ''' <summary>Pumps the UI thread's messages for about ms milliseconds.</summary>
     Public Sub Pump(Optional ms As Integer = 50)

@@ -25,7 +25,7 @@ Public Class UploadErrorPathTests
             Assert.All(t.Rows.Cast(Of DataRow)(), Sub(r) Assert.Equal(CDec(r(0)) - 94800D, CDec(r(1))))
             Assert.Empty(TestSupport.LocalRows("SELECT * FROM CarcassEntry").Rows)
         Finally
-            LogonPalletCarcassJobTests.ServerExec("DELETE FROM BONINGENTRY WHERE fldBoningEntryBodyNumber BETWEEN '95001' AND '95101'")
+            TestSupport.ServerExec("IXRORIO", "DELETE FROM BONINGENTRY WHERE fldBoningEntryBodyNumber BETWEEN '95001' AND '95101'")
         End Try
     End Sub
 
@@ -59,7 +59,7 @@ Public Class UploadErrorPathTests
             If unreachableService Then
                 mdlRenveTec.strIXRORIOWebServicesURL = Unreachable
             Else
-                LogonPalletCarcassJobTests.ServerExec("ALTER TABLE " & serverTable & " RENAME TO " & serverTable & "_away")
+                TestSupport.ServerExec("IXRORIO", "ALTER TABLE " & serverTable & " RENAME TO " & serverTable & "_away")
             End If
             Using d As New DialogAnswerer()
                 Select Case table
@@ -73,10 +73,10 @@ Public Class UploadErrorPathTests
             Assert.Equal(2, TestSupport.LocalRows("SELECT * FROM " & table).Rows.Count)
         Finally
             TestSupport.LoadProgramConfig()
-            If Not unreachableService Then LogonPalletCarcassJobTests.ServerExec("ALTER TABLE " & serverTable & "_away RENAME TO " & serverTable)
-            LogonPalletCarcassJobTests.ServerExec("DELETE FROM BONINGENTRY WHERE fldBoningEntryBodyNumber IN ('95201', '95202')")
-            LogonPalletCarcassJobTests.ServerExec("DELETE FROM PalletDetails WHERE fldPalletID > @p0", lastPallet)
-            LogonPalletCarcassJobTests.ServerExec("DELETE FROM PALLET WHERE fldPalletID > @p0", lastPallet)
+            If Not unreachableService Then TestSupport.ServerExec("IXRORIO", "ALTER TABLE " & serverTable & "_away RENAME TO " & serverTable)
+            TestSupport.ServerExec("IXRORIO", "DELETE FROM BONINGENTRY WHERE fldBoningEntryBodyNumber IN ('95201', '95202')")
+            TestSupport.ServerExec("IXRORIO", "DELETE FROM PalletDetails WHERE fldPalletID > @p0", lastPallet)
+            TestSupport.ServerExec("IXRORIO", "DELETE FROM PALLET WHERE fldPalletID > @p0", lastPallet)
         End Try
     End Sub
 End Class
