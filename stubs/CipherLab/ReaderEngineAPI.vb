@@ -2,7 +2,7 @@
 ' engine is on: each barcode read (a line of standard input, or StandInScanInput.Submit) is kept and
 ' announced as on the device, by the window message registered as "WM_DECODEDATA" (coredll
 ' RegisterWindowMessage, stubs/native) with WParam 7, posted to every MessageWindow. GetDecodeData then
-' writes the kept barcode into the caller's buffer string and returns its length.
+' hands back the kept barcode in place of the caller's buffer string and returns its length.
 Imports System.Runtime.InteropServices
 Imports Microsoft.WindowsCE.Forms
 
@@ -32,8 +32,8 @@ Namespace Reader
         End Function
 
         ''' <summary>
-        ''' Writes the oldest unread barcode over the start of data (at most length characters; the
-        ''' rest of the buffer stays as it was) and returns the number of characters written.
+        ''' Sets data to the oldest unread barcode alone (at most length characters), as the device
+        ''' library does, and returns its length.
         ''' </summary>
         Public Shared Function GetDecodeData(ByRef data As String, length As Integer) As Integer
             Dim barcode As String
@@ -41,9 +41,8 @@ Namespace Reader
                 If s_data.Count = 0 Then Return 0
                 barcode = s_data.Dequeue()
             End SyncLock
-            If data Is Nothing Then data = ""
             If barcode.Length > length Then barcode = barcode.Substring(0, length)
-            data = barcode & If(data.Length > barcode.Length, data.Substring(barcode.Length), "")
+            data = barcode
             Return barcode.Length
         End Function
 

@@ -1,32 +1,31 @@
 ' The scanner: every ScannerType builds its driver when a scanning screen opens, and a barcode read
-' by the device reaches the screen's ProcessBarcodeRead (here the offline MSA grading screen, whose
-' first scan fills the kill number without its side letter).
+' by the device reaches the screen (here Order Pickup, which counts the scanned product).
 Imports RenveTec
 
 Public Class ScannerTests
 
     <Theory>
-    <InlineData("DATALOGIC", True)>
-    <InlineData("CIPHERLAB", True)>
-    <InlineData("HONEYWELL", True)>
-    <InlineData("INTERMEC", True)>
-    <InlineData("MOTOROLA", True)>
-    <InlineData("POINTMOBILE", False)>
-    Public Sub ScanningScreenOpensAndReceivesScans(scannerType As String, fedByScanInput As Boolean)
-        TestSupport.LoadProgramConfig()
+    <InlineData("DATALOGIC")>
+    <InlineData("CIPHERLAB")>
+    <InlineData("HONEYWELL")>
+    <InlineData("INTERMEC")>
+    <InlineData("MOTOROLA")>
+    Public Sub OrderPickupCountsAProductScannedWithEachScannerType(scannerType As String)
+        TestSupport.UseFreshLocalDb()
         mdlRenveTec.strScannerType = scannerType
         TestSupport.ResetScanner()
-        Dim f As frmMSAGradingOffLine = Nothing
-        Using d As New DialogAnswerer()
+        Using New DialogAnswerer()
+            clsSQLServer.DownloadProducts_SQL()
+        End Using
+        Dim f As frmOrderPick = Nothing
+        Using d As New DialogAnswerer(DialogResult.Yes)
             Try
-                f = TestSupport.ShowForm(New frmMSAGradingOffLine())
-                Assert.True(f.Visible)
+                f = TestSupport.ShowForm(New frmOrderPick())
                 Assert.Equal(scannerType, GetScannerTypeName())
-                If fedByScanInput Then
-                    StandInScanInput.Submit("123456L")
-                    Assert.True(TestSupport.PumpUntil(Function() f.txtKillNumber.Text = "123456"), "kill number: " & f.txtKillNumber.Text)
-                End If
-                Assert.Empty(d.Texts)
+                TestSupport.Click(f.btnStart)
+                StandInScanInput.Submit("9312345000104")
+                Assert.True(TestSupport.PumpUntil(Function() TestSupport.LocalRows("SELECT Quantity FROM Products WHERE Quantity > 0").Rows.Count = 1), d.ToString())
+                Assert.Equal({"Do you want to do new Order Pick?"}, d.Texts.ToArray())
             Finally
                 TestSupport.CloseForm(f)
             End Try
