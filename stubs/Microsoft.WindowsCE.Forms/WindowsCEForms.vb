@@ -1,7 +1,12 @@
 ' Stand-in for Microsoft.WindowsCE.Forms of the .NET Compact Framework (not on the desktop or Mono).
 ' MessageWindow receives window messages on the thread that created it; device stand-ins post to it
-' with MessageWindow.PostMessage, as the device's own PostMessage does. InputPanel is the soft keyboard,
+' with MessageWindow.PostMessage, as the device's own PostMessage does, and native ones with coredll's
+' PostMessage (stubs/native). A native scanner stand-in takes its barcodes (StandInScanInput) through
+' its result-target window, with the registered message "StandInScanInput": WParam turns the input on
+' or off, LParam is the native function each barcode is handed to. InputPanel is the soft keyboard,
 ' which a desktop does not have: Enabled is kept and shows nothing.
+Imports System.Runtime.InteropServices
+
 Namespace Microsoft.WindowsCE.Forms
 
     Public Structure Message
@@ -21,10 +26,29 @@ Namespace Microsoft.WindowsCE.Forms
     Public Class MessageWindow
         Implements IDisposable
 
+        Private Delegate Function PostMessageCallback(hwnd As IntPtr, msg As Integer, wparam As IntPtr, lparam As IntPtr) As Boolean
+        Private Delegate Sub NativeScan(<MarshalAs(UnmanagedType.LPStr)> barcode As String)
+
         Private Shared ReadOnly s_windows As New Dictionary(Of IntPtr, MessageWindow)
         Private Shared s_next As Integer = &H1000
+        Private Shared ReadOnly s_postFromNative As PostMessageCallback = Function(h, msg, w, l) PostMessage(Message.Create(h, msg, w, l))
+        Private Shared ReadOnly s_scanInputMessage As Integer
         Private ReadOnly m_hwnd As IntPtr
         Private ReadOnly m_marshal As Control
+        Private m_scanInput As StandInScanInput
+
+        <DllImport("coredll.dll")>
+        Private Shared Sub StandInSetPostMessage(post As PostMessageCallback)
+        End Sub
+
+        <DllImport("coredll.dll")>
+        Private Shared Function RegisterWindowMessage(name As String) As Integer
+        End Function
+
+        Shared Sub New()
+            StandInSetPostMessage(s_postFromNative)
+            s_scanInputMessage = RegisterWindowMessage("StandInScanInput")
+        End Sub
 
         Public Sub New()
             m_marshal = New Control()
@@ -54,10 +78,18 @@ Namespace Microsoft.WindowsCE.Forms
             End SyncLock
             w.m_marshal.BeginInvoke(New Action(Sub()
                                                    Dim copy As Message = m
-                                                   w.WndProc(copy)
+                                                   If copy.Msg = s_scanInputMessage Then w.TakeScanInput(copy) Else w.WndProc(copy)
                                                End Sub))
             Return True
         End Function
+
+        Private Sub TakeScanInput(m As Message)
+            If m_scanInput Is Nothing Then
+                Dim scan = CType(Marshal.GetDelegateForFunctionPointer(m.LParam, GetType(NativeScan)), NativeScan)
+                m_scanInput = New StandInScanInput(Sub(barcode) scan(barcode))
+            End If
+            m_scanInput.Enabled = m.WParam <> IntPtr.Zero
+        End Sub
 
         ''' <summary>Posts to every open window; used by device stand-ins that broadcast a registered message.</summary>
         Public Shared Function PostToAll(msg As Integer, wparam As IntPtr, lparam As IntPtr) As Integer

@@ -1,7 +1,12 @@
 /* Stand-in for PM_DecodeApi.dll, the Point Mobile scan engine that 001_DecodeApinet P/Invokes.
  * It keeps the settings: a value written with DecodeApiSet (number and buffer) or a symbology
- * property is read back by DecodeApiGet and the sym-prop getters. It has no scan engine, so it
- * never posts a decode message and reports no module type and no image.
+ * property is read back by DecodeApiGet and the sym-prop getters. It reports an SE955 scan module
+ * and captures no image. Each barcode read (a line of standard input, or StandInScanInput.Submit)
+ * is kept as the decode result and announced with WM_DECODE_DONE, posted to the result-target
+ * window with coredll's PostMessage (stubs/native/coredll.c). The barcodes come through that
+ * window: whenever the result target or decoding is set, the window is sent the registered message
+ * "StandInScanInput" (WParam: decoding on; LParam: the function each barcode is handed to), which
+ * the MessageWindow stand-in (stubs/Microsoft.WindowsCE.Forms) answers with the scanner's input.
  * Built by stubs/CipherLab/Reader.vbproj. Calls return 1 (TRUE) for success, as the wrapper expects. */
 #include <stdint.h>
 #include <stdlib.h>
@@ -57,11 +62,51 @@ static uint32_t get(uint32_t key, void *buf, uint32_t size, uint32_t *number)
     return 1;
 }
 
-int32_t DecodeApiInit(void) { return 1; }
+#define INFO_MODULE_TYPE 0x00020001u
+#define CONFIG_DECODE_ENABLE 0x00030003u
+#define CONFIG_RESULT_TARGET 0x00030004u
+#define CONFIG_RESULT 0x00030007u
+#define MODULE_SE955 7
+#define WM_DECODE_DONE (0x400 + 0x7777)
+
+unsigned RegisterWindowMessage(const char *name);
+int32_t PostMessageW(intptr_t hwnd, uint32_t msg, intptr_t wparam, intptr_t lparam);
+
+/* DECODE_RESULT as the wrapper marshals it under Mono, where its characters are single bytes. */
+typedef struct {
+    char value[260], sym_name[260], sym_id; uint32_t sym_type; char letter, modifier;
+    uint32_t length; char value_ex[3900]; uint32_t millis;
+} decode_result;
+
+static uint32_t number_of(uint32_t key)
+{
+    uint32_t n;
+    get(key, NULL, 0, &n);
+    return n;
+}
+
+static void decode(const char *barcode)
+{
+    decode_result r;
+    memset(&r, 0, sizeof r);
+    strncpy(r.value, barcode, sizeof r.value - 1);
+    strncpy(r.value_ex, barcode, sizeof r.value_ex - 1);
+    r.length = strlen(r.value_ex);
+    put(CONFIG_RESULT, &r, sizeof r, r.length);
+    PostMessageW(number_of(CONFIG_RESULT_TARGET), WM_DECODE_DONE, 0, 0);
+}
+
+int32_t DecodeApiInit(void) { return put(INFO_MODULE_TYPE, NULL, 0, MODULE_SE955); }
 int32_t DecodeApiDeinit(void) { return 1; }
 
 uint32_t DecodeApiSet(uint32_t index, void *buf, uint32_t size, uint32_t number)
-{ return put(index, buf, size, number); }
+{
+    uint32_t ok = put(index, buf, size, number);
+    if (index == CONFIG_RESULT_TARGET || index == CONFIG_DECODE_ENABLE)
+        PostMessageW(number_of(CONFIG_RESULT_TARGET), RegisterWindowMessage("StandInScanInput"),
+                     number_of(CONFIG_DECODE_ENABLE) != 0, (intptr_t)decode);
+    return ok;
+}
 
 uint32_t DecodeApiGet(uint32_t index, void *buf, uint32_t size, uint32_t number, uint32_t *pnumber)
 { (void)number; return get(index, buf, size, pnumber); }

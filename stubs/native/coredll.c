@@ -1,5 +1,6 @@
 /* Stand-in for coredll.dll of Windows CE: RegisterWindowMessage, which the program and the
- * CipherLab stand-in call, and SetLocalTime (clsSQLServer.SetDeviceTime). As on Windows, one name (compared without case) always yields the same
+ * scanner stand-ins call, PostMessage, by which native stand-ins (PM_DecodeApi) post to a
+ * MessageWindow, and SetLocalTime (clsSQLServer.SetDeviceTime). As on Windows, one name (compared without case) always yields the same
  * message id, and ids are handed out from 0xC000 up. Built by stubs/CipherLab/Reader.vbproj. */
 #include <stdint.h>
 #include <stdlib.h>
@@ -39,6 +40,18 @@ unsigned RegisterWindowMessageW(const uint16_t *name)
     for (i = 0; name[i] && i < sizeof buf - 1; i++) buf[i] = name[i] < 0x80 ? (char)name[i] : '?';
     buf[i] = 0;
     return register_utf8(buf);
+}
+
+/* PostMessage: the MessageWindow stand-in (stubs/Microsoft.WindowsCE.Forms) hands over how to post
+ * to its windows with StandInSetPostMessage when its first window opens; until then nothing is posted. */
+typedef int32_t (*post_message_fn)(intptr_t hwnd, uint32_t msg, intptr_t wparam, intptr_t lparam);
+static post_message_fn post_message;
+
+void StandInSetPostMessage(post_message_fn post) { post_message = post; }
+
+int32_t PostMessageW(intptr_t hwnd, uint32_t msg, intptr_t wparam, intptr_t lparam)
+{
+    return post_message ? post_message(hwnd, msg, wparam, lparam) : 0;
 }
 
 /* SetLocalTime: the device clock. This machine's clock is never changed: the device's time is kept as an

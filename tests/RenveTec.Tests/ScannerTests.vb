@@ -10,6 +10,7 @@ Public Class ScannerTests
     <InlineData("HONEYWELL")>
     <InlineData("INTERMEC")>
     <InlineData("MOTOROLA")>
+    <InlineData("POINTMOBILE")>
     Public Sub OrderPickupCountsAProductScannedWithEachScannerType(scannerType As String)
         TestSupport.UseFreshLocalDb()
         mdlRenveTec.strScannerType = scannerType
