@@ -57,8 +57,8 @@ Partial Public Class frmSubOperations
             RefreshDataGrid()
 
             ' SelectedValue can only select an entry after DataSource and ValueMember are set. 3
-            ' must be an fldProductTypeID present in the loaded types.
-            cmbProductType.SelectedValue = 3
+            ' must be an fldProductTypeID present in the loaded types, given as the column's Short.
+            cmbProductType.SelectedValue = 3S
             'Intiate scanning object
             m_sdScanner = New ScannerDevice(Me)
             m_sdScanner.Enabled = True
@@ -361,7 +361,7 @@ Partial Public Class frmSubOperations
                         ' 50 / 1000 = 0.200.
                         txtProductWeight.Text = Format(((CSng(Mid(strBarCode, 14, 3)) * 50) / 1000), "0.000")
                         strEAN128 = MergeToEANBarcode(txtProductCode.Text, txtProductWeight.Text)
-                        ProcessData(strEAN128)
+                        ProcessData(strEAN128, strBarCode)
                     Else
                         lblMsg.Text = "Previously Scanned!"
                         MsgBox("Barcode has been scanned!", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "Barcode Error")
@@ -384,7 +384,7 @@ Partial Public Class frmSubOperations
                             txtProductCode.Text = ""
                             txtProductWeight.Text = ""
 
-                            ProcessData(strEAN128)
+                            ProcessData(strEAN128, strBarCode)
                         Else
                             lblMsg.Text = "Not a valid EAN Barcode!"
                             MsgBox("Not a valid EAN Barcode!", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "Barcode Error")
@@ -399,13 +399,13 @@ Partial Public Class frmSubOperations
                     If CheckDuplicatetReadSubOperation(strBarCode) = False Then
                         If CheckEAN128BarcodeValid(strBarCode) = True Then
                             txtProductCode.Text = CLng(Mid(strBarCode, 4, 12))
-                            txtProductWeight.Text = CSng(CSng(Mid(strBarCode, 21, 6)) / 1000)
+                            txtProductWeight.Text = CSng(CSng(Mid(strBarCode, 21, 6)) / If(Mid(strBarCode, 17, 4) = "3103", 1000, 100))
                             strEAN128 = MergeToEANBarcode(txtProductCode.Text, txtProductWeight.Text)
 
                             txtProductCode.Text = ""
                             txtProductWeight.Text = ""
 
-                            ProcessData(strEAN128)
+                            ProcessData(strEAN128, strBarCode)
                         Else
                             lblMsg.Text = "Not a valid EAN Barcode!"
                             MsgBox("Not a valid EAN Barcode!", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "Barcode Error")
@@ -436,7 +436,7 @@ Partial Public Class frmSubOperations
                             txtProductCode.Text = ""
                             txtProductWeight.Text = ""
 
-                            ProcessData(strEAN128)
+                            ProcessData(strEAN128, strBarCode)
                         Else
                             lblMsg.Text = "Not a valid EAN Barcode!"
                             MsgBox("Not a valid EAN Barcode!", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "Barcode Error")
@@ -463,7 +463,7 @@ Partial Public Class frmSubOperations
                             txtProductCode.Text = ""
                             txtProductWeight.Text = ""
 
-                            ProcessData(strEAN128)
+                            ProcessData(strEAN128, strBarCode)
                         Else
                             lblMsg.Text = "Not a valid EAN Barcode!"
                             MsgBox("Not a valid EAN Barcode!", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "Barcode Error")
@@ -906,9 +906,10 @@ Partial Public Class frmSubOperations
 #Region " Process BarCode (Processdata)"
     ''' <summary>
     ''' Accepts only strings that pass the EAN128 check, looks up the product, and inserts one
-    ''' record using the current quantity and product type.
+    ''' record using the current quantity and product type, stored under the scanned label when one
+    ''' is given so that CheckDuplicatetReadSubOperation finds it again.
     ''' </summary>
-    Private Sub ProcessData(ByVal strBarcodeEAN128 As String)
+    Private Sub ProcessData(ByVal strBarcodeEAN128 As String, Optional ByVal strBarcodeScanned As String = Nothing)
         'Accept the bar code data and process
         Try
 
@@ -928,7 +929,7 @@ Partial Public Class frmSubOperations
                     ' txtProductQTY must hold a number here. Empty text or the "QTY" placeholder
                     ' makes CSng throw, which is reported by the Catch below and nothing is
                     ' inserted. The weight comes from the merged barcode, not from the weight box.
-                    InsertSubOperationRecord(strBarcodeEAN128, CLng(strProductCode), Convert.ToSingle(clsGS1.GetWeight(strBarcodeEAN128)), CSng(txtProductQTY.Text), CInt(cmbProductType.SelectedValue), ExtractTransactionNo(strBarcodeEAN128), intCurrentOperator)
+                    InsertSubOperationRecord(If(strBarcodeScanned, strBarcodeEAN128), CLng(strProductCode), Convert.ToSingle(clsGS1.GetWeight(strBarcodeEAN128)), CSng(txtProductQTY.Text), CInt(cmbProductType.SelectedValue), ExtractTransactionNo(strBarcodeEAN128), intCurrentOperator)
 
                     RefreshDataGrid()
                 End If
