@@ -33,9 +33,9 @@ Public Class clsGS1
         Dim intReturnValue As String = ""
         Dim intLoop As Integer = 0
         Dim tmpObj As clsGS1.GS1Identifier
-        ' Default when the identifier is not found: an empty string for SERIAL and "1" for every
-        ' other identifier.
-        If intIdentifier = clsGS1.GS1Identifier.SERIAL Then
+        ' Default when the identifier is not found: an empty string for SERIAL and QTY and "1" for
+        ' every other identifier.
+        If intIdentifier = clsGS1.GS1Identifier.SERIAL Or intIdentifier = clsGS1.GS1Identifier.QTY Then
             intReturnValue = ""
         Else
             intReturnValue = 1

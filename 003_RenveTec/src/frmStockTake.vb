@@ -67,7 +67,7 @@ Public Class frmStockTake
             btnEnter.Enabled = False
             ImportDataSet = GetStockTakeLocationRecords()
             ' SelectedValue is fldStockTakeLocationID. Every scan row on this screen is written
-            ' with it as the location, except the two price-embedded branches that pass 0.
+            ' with it as the location.
             cmbLocations.DataSource = ImportDataSet.Tables("dsData")
             cmbLocations.DisplayMember = "fldStockTakeLocationDescription"
             cmbLocations.ValueMember = "fldStockTakeLocationID"
@@ -273,8 +273,8 @@ Public Class frmStockTake
                     Dim strEANBarcode As String
 
                     strEANBarcode = mdlRenveTec.MergeToEANBarcodeFromProductCode(txtProductCode.Text, txtProductWeight.Text)
-                    ' An empty QTY box counts as 1.
-                    If txtProductQTY.Text = "" Then txtProductQTY.Text = "1"
+                    ' An empty QTY box, or one showing its caption, counts as 1.
+                    If txtProductQTY.Text = "" Or txtProductQTY.Text = "QTY" Then txtProductQTY.Text = "1"
 
                     ' Here the row is written before ProcessData runs, whatever it returns. When
                     ' the merged barcode carries a quantity section, ProcessData uses that instead
@@ -1114,12 +1114,11 @@ Public Class frmStockTake
                                             txtProductWeight.Text = Format(Decimal.Divide(sngProductPrice, sngProductWeight), "0.000")
                                             txtProductQTY.Text = "1"
                                     End Select
-                                    ' These two price-embedded branches write location 0 instead
-                                    ' of the selected location. They insert before ProcessData
+                                    ' These two price-embedded branches insert before ProcessData
                                     ' runs, whatever it returns. The merged barcode is built from
                                     ' objPackSize, while the text box keeps the short code.
                                     strNewBarcode = MergeToEANBarcode(objPackSize, txtProductWeight.Text)
-                                    InsertScanRecord(strNewBarcode, 0, 1)
+                                    InsertScanRecord(strNewBarcode, cmbLocations.SelectedValue, 1)
                                     ProcessData(strNewBarcode, 1)
                                 ElseIf Mid(strCode, 1, 2) = "02" Then
                                     Select Case strPriceEmbeddedBarcodeFormat
@@ -1146,7 +1145,7 @@ Public Class frmStockTake
                                             txtProductQTY.Text = "1"
                                     End Select
                                     strNewBarcode = MergeToEANBarcode(objPackSize, txtProductWeight.Text)
-                                    InsertScanRecord(strNewBarcode, 0, 1)
+                                    InsertScanRecord(strNewBarcode, cmbLocations.SelectedValue, 1)
                                     ProcessData(strNewBarcode, 1)
                                 Else
                                     ' Any other twelve-digit scan is taken as a plain retail code.
