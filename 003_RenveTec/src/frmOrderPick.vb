@@ -228,6 +228,8 @@ Public Class frmOrderPick
     End Sub
 
     Private Sub btnStart_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnStart.Click
+        ' Enable the scanner, which End turned off
+        m_sdScanner.Enabled = True
         Try
             Select Case MsgBox("Do you want to do new Order Pick?", _
                                 MsgBoxStyle.YesNo, "New Order Pick")
