@@ -44,7 +44,9 @@ Public Class frmMSALotOffLine
 
     Private Sub btnUpdate_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSave.Click
         Try
-
+            btnSave.Enabled = False
+            SaveLotDataOffline(CLng(txtLotNo.Text), CDate(txtDate.Text), txtBreedPercentage.Text, txtHungStyle.Text, chkHGP.Checked, chkRinseFlush.Checked, chkMilkFedVealer.Checked, chkSaleYard.Checked)
+            lblPrompt.Text = "Lot Data updated Successfully."
         Catch SQLExcept As SqlCeException
             If SQLExcept.Message <> "" Then
                 MessageBox.Show(SQLExcept.Message)

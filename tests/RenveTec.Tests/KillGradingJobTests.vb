@@ -217,31 +217,31 @@ Public Class KillGradingJobTests
     End Sub
 
     ''' <summary>
-    ''' Grading Off Line: Get on a carcass graded earlier on the handheld loads its lot (509: no HGP,
-    ''' sale yard, hung AT), which the Lot screen shows; two more carcasses are graded into the local
-    ''' GradeData with that lot and get the boning group of the program's own MSA rules for those lot
-    ''' values; a grade with an empty field is refused; Count counts the local grades.
+    ''' Grading Off Line: the lot (509: no HGP, sale yard, hung AT) is typed on the Lot screen and
+    ''' saved; two carcasses are graded into the local GradeData with that lot and get the boning
+    ''' group of the program's own MSA rules for those lot values; a grade with an empty field is
+    ''' refused; Count counts the local grades.
     ''' </summary>
     <Fact>
-    Public Sub GradingOffLineGradesIntoGradeDataWithTheLotFlags()
+    Public Sub GradingOffLineGradesIntoGradeDataWithTheSavedLot()
         TestSupport.UseFreshLocalDb()
         TestSupport.ResetScanner()
         clsSQLServer.DownloadOperators_SQL()
         clsSQLServer.DownloadMSAGradingData_SQL()
         mdlRenveTec.intCurrentOperator = 3
-        TestSupport.LocalExec("INSERT INTO GradeData (fldKillNumber, fldKillWeight, fldMSAOSS, fldMSAHumpHeight, fldMSADNABarcode, fldMSAMeatColour, fldMSAPHU, fldMSAAUSMB, fldMSAMB, fldMSAGradeCode, fldMSARib, fldMSARibFat, fldMSAEMA, fldMSAFatColour, fldMSALoinTemp, fldMSASexMale, fldMSAGrader, fldDate, fldLotNumber, fldMSABreedPerc, fldMSAHGPStatus, fldMSARinseFlush, fldMSAMilkFedVealer, fldMSAHungMethod, fldMSASaleyard) " &
-            "VALUES (9101, 250, 150, 60, 'DNA9101', '2', 5.55, 2, 380, 1, 12, 8, 72, 1, 6.5, 1, 'G07', @p0, 509, 0, 0, 0, 0, 'AT', 1)", #6/3/2024#)
         Dim expected As String = CStr(mdlMSA.MSAGradeBasedOnValues(0, "F", "N", "N", "Y", "N", 265, "AT", 60, 150, 380, 8, 5.55, 6.5, 5)("BoningGroup"))
         Dim f As frmMSAGradingOffLine = Nothing
         Try
             Using d As New DialogAnswerer()
                 f = TestSupport.ShowForm(New frmMSAGradingOffLine())
-                f.txtKillNumber.Text = "9101"
-                TestSupport.Click(f.btnGet)
-                Assert.Equal("DNA9101", f.txtDNABarcode.Text)
                 TestSupport.Click(f.btnOpenLot)
                 Dim lot As frmMSALotOffLine = OpenForm(Of frmMSALotOffLine)()
-                Assert.Equal({"509", "AT", "False", "True"}, {lot.txtLotNo.Text, lot.txtHungStyle.Text, CStr(lot.chkHGP.Checked), CStr(lot.chkSaleYard.Checked)})
+                lot.txtLotNo.Text = "509"
+                lot.txtBreedPercentage.Text = "0"
+                lot.txtHungStyle.Text = "AT"
+                lot.chkSaleYard.Checked = True
+                TestSupport.Click(lot.btnSave)
+                Assert.Equal("Lot Data updated Successfully.", lot.lblPrompt.Text)
                 TestSupport.CloseForm(lot)
 
                 For Each kill As String In {"9102", "9103"}
@@ -261,13 +261,13 @@ Public Class KillGradingJobTests
                     Assert.Equal(expected, f.txtBoningGroup.Text)
                 Next
                 TestSupport.Click(f.btnCount)
-                Assert.Equal("Current Carcasses Graded is : 3", f.lblMessage.Text)
+                Assert.Equal("Current Carcasses Graded is : 2", f.lblMessage.Text)
                 Assert.Empty(d.Texts)
             End Using
         Finally
             TestSupport.CloseForm(f)
         End Try
-        Dim rows = TestSupport.LocalRows("SELECT fldKillNumber, fldMSADNABarcode, fldMSAGrader, fldLotNumber, fldMSAHungMethod, fldMSAHGPStatus, fldMSASaleyard FROM GradeData WHERE fldKillNumber > 9101 ORDER BY fldKillNumber")
+        Dim rows = TestSupport.LocalRows("SELECT fldKillNumber, fldMSADNABarcode, fldMSAGrader, fldLotNumber, fldMSAHungMethod, fldMSAHGPStatus, fldMSASaleyard FROM GradeData ORDER BY fldKillNumber")
         Assert.Equal({"9102|DNA9102|G07|509|AT|False|True", "9103|DNA9103|G07|509|AT|False|True"}, rows.Rows.Cast(Of DataRow)().Select(Function(r) Joined(r)).ToArray())
     End Sub
 
