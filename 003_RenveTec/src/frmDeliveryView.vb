@@ -6,13 +6,6 @@ Imports System.Data.SqlServerCe
 ''' </summary>
 Public Class frmDeliveryView
 
-    ''' <summary>
-    ''' Reloads on every activation so deliveries added in frmDeliveryAdd appear on return.
-    ''' </summary>
-    Private Sub frmDeliveryView_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
-        RefreshDataGrid()
-    End Sub
-
     Private Sub frmDeliveryView_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         RefreshDataGrid()
     End Sub
@@ -40,7 +33,8 @@ Public Class frmDeliveryView
 
     Private Sub btnAddNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAddNew.Click
         Dim frm As New frmDeliveryAdd
-        frm.Show()
+        frm.ShowDialog()
+        RefreshDataGrid()
     End Sub
 
     Private Sub btnDeleteCurrent_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDeleteCurrent.Click

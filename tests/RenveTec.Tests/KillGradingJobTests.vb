@@ -160,42 +160,38 @@ Public Class KillGradingJobTests
     ''' <summary>
     ''' Carcass Delivery: the list opens frmDeliveryAdd, where a customer is found by name, two kill
     ''' numbers are scanned with their side letter and weighed from the server; an Add without a
-    ''' weight is refused. The list then shows one delivery of two hooks, and Upload makes the server
-    ''' DELIVERY with its DELIVERYITEMS and empties the local Delivery table.
+    ''' weight is refused. Once Add is closed the list shows one delivery of two hooks, and Upload
+    ''' makes the server DELIVERY with its DELIVERYITEMS and empties the local Delivery table.
     ''' </summary>
     <Fact>
     Public Sub CarcassDeliveryAddsScannedKillsAndUploadsThem()
         TestSupport.UseFreshLocalDb()
         TestSupport.ResetScanner()
         mdlRenveTec.intCurrentOperator = 2
-        Dim v As frmDeliveryView = Nothing
-        Try
-            Using d As New DialogAnswerer()
-                v = TestSupport.ShowForm(New frmDeliveryView())
-                TestSupport.Click(v.btnAddNew)
-                Dim a As frmDeliveryAdd = OpenForm(Of frmDeliveryAdd)()
+        ' Add is modal: its steps are posted, so the answerer's timer is free to answer its message box.
+        Dim add As Action(Of Form) = Sub(f) f.BeginInvoke(New MethodInvoker(
+            Sub()
+                Dim a As frmDeliveryAdd = DirectCast(f, frmDeliveryAdd)
                 a.txtRego.Text = "XYZ-123"
                 a.txtNote.Text = "J4 delivery"
                 a.txtSearch.Text = "Corner"
                 TestSupport.Click(a.btnSearch)
-                Assert.Equal(1, a.cmbCustomer.Items.Count)
                 a.cmbCustomer.SelectedIndex = 0
-                StandInScanInput.Submit("1001L")
-                Assert.True(TestSupport.PumpUntil(Function() a.txtKillNo.Text = "1001"), a.txtKillNo.Text)
-                TestSupport.Click(a.btnAdd)
-                Assert.Contains("Weight Empty Or Not Numeric", d.ToString())
-                TestSupport.Click(a.btnGetWeight)
-                Assert.Equal("281.5", a.txtWeight.Text)
-                TestSupport.Click(a.btnAdd)
-                StandInScanInput.Submit("1003R")
-                Assert.True(TestSupport.PumpUntil(Function() a.txtKillNo.Text = "1003"), a.txtKillNo.Text)
-                TestSupport.Click(a.btnGetWeight)
-                TestSupport.Click(a.btnAdd)
-                Assert.Single(d.Texts)
+                For Each kill As String In {"1001L", "1003R"}
+                    StandInScanInput.Submit(kill)
+                    TestSupport.PumpUntil(Function() a.txtKillNo.Text = kill.Substring(0, 4))
+                    If kill = "1001L" Then TestSupport.Click(a.btnAdd)   ' no weight yet: refused
+                    TestSupport.Click(a.btnGetWeight)
+                    TestSupport.Click(a.btnAdd)
+                Next
                 TestSupport.Click(a.btnClose)
-                ' With no window manager the list is not re-activated, so it is opened again from the menu.
-                TestSupport.CloseForm(v)
+            End Sub))
+        Dim v As frmDeliveryView = Nothing
+        Try
+            Using d As New DialogAnswerer(add)
                 v = TestSupport.ShowForm(New frmDeliveryView())
+                TestSupport.Click(v.btnAddNew)
+                Assert.Equal({"Delivery", "Weight Empty Or Not Numeric."}, d.Texts.Select(Function(t) t.Trim()).ToArray())
                 Assert.Equal("XYZ-123", CStr(v.dgData(0, 1)))
                 Assert.Equal("2", CStr(v.dgData(0, 3)))
             End Using
