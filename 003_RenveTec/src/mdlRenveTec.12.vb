@@ -842,9 +842,8 @@ Partial Module mdlRenveTec
                 'Store the row count in case we want to show the user the number of records
                 rows = dsProducts.Tables("dsProducts").Rows.Count
 
-                ' A quantity is taken only when exactly one row matches. No row, several rows, a
-                ' missing database file and a caught error all give 0. A caller cannot tell these
-                ' apart from a stored quantity of 0.
+                ' A quantity is taken only when exactly one row matches. No row or several rows
+                ' give -1; a missing database file and a caught error give 0.
                 If rows = 1 Then
                     'A record was found, so return the quantity
                     If IsDBNull(dsProducts.Tables("dsProducts").Rows(0).Item("Quantity")) Then
@@ -858,7 +857,7 @@ Partial Module mdlRenveTec
 
                 Else
                     'No matching record was found by that product code, 
-                    GetProductQuantity = 0
+                    GetProductQuantity = -1
 
                 End If
 

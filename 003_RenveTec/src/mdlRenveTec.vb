@@ -276,9 +276,7 @@ Partial Module mdlRenveTec
                 lngEANBarcode = CLng(strAltBarcode)
             End If
 
-            ' New total is the stored quantity plus the scanned quantity, e.g. 4 on hand and
-            ' intQTY 1 gives 5.
-            intQuantity = GetProductQuantity(lngEANBarcode.ToString) + intQTY
+            intQuantity = GetProductQuantity(lngEANBarcode.ToString)
             If intQuantity = -1 Then
                 ' *********************************
                 ' Product Does not exist in local 
@@ -289,7 +287,9 @@ Partial Module mdlRenveTec
                 ' Update Local Database
                 '   Tables Product and Product Scans
                 ' ********************************
-                UpdateDatabase(strEAN128Barcode, intQuantity, intQTY)
+                ' New total is the stored quantity plus the scanned quantity, e.g. 4 on hand and
+                ' intQTY 1 gives 5.
+                UpdateDatabase(strEAN128Barcode, intQuantity + intQTY, intQTY)
                 Return True
             End If
         Catch ex As Exception
