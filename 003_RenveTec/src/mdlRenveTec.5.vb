@@ -441,7 +441,8 @@ Partial Module mdlRenveTec
 
     End Function
     ''' <summary>
-    ''' A product code is valid only if it maps to a non-empty product barcode.
+    ''' A product code is valid only if it maps to a product barcode (a BIGINT): the lookup's
+    ''' "Not Found" and "Null" are not numbers.
     ''' </summary>
     Public Function CheckProductCodeEntry(ByVal strProductCode As String) As Boolean
 
@@ -449,7 +450,7 @@ Partial Module mdlRenveTec
 
         Try
 
-            If Len(GetProductBarcodeByProductCode(strProductCode)) > 0 Then CheckProductCodeEntry = True
+            If IsNumeric(GetProductBarcodeByProductCode(strProductCode)) Then CheckProductCodeEntry = True
 
         Catch ex As Exception
 
