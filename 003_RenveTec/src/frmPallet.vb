@@ -431,9 +431,9 @@ Public Class frmPallet
             If CheckEAN128BarcodeValid(strBarcodeEAN128) Then
                 Dim strProductCode As String = ExtractProductCode(strBarcodeEAN128)
                 lblMsg.Text = "Processing " & strProductCode & " ..."
-                ' "Not Found" is the value GetProductDescription returns for an unknown code;
-                ' nothing is inserted in that case.
-                If GetProductDescription(strProductCode) = "Not Found" Then
+                ' "" is the value GetProductDescription returns for an unknown code; nothing is
+                ' inserted in that case.
+                If GetProductDescription(strProductCode) = "" Then
                     lblMsg.Text = strProductCode & " does not exist!"
                     MsgBox(strProductCode & " does not exist!", MsgBoxStyle.Exclamation, _
                     "Barcode Error")

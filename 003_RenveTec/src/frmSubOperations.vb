@@ -919,7 +919,7 @@ Partial Public Class frmSubOperations
                 lblMsg.Text = "Processing " & strProductCode & " ..."
                 ' "Not Found" must match the lookup's missing-product result exactly. Any other
                 ' text is taken as a description and the record is inserted.
-                If GetProductDescription(strProductCode) = "Not Found" Then
+                If GetProductDescription(strProductCode) = "" Then
                     lblMsg.Text = strProductCode & " does not exist!"
                     MsgBox(strProductCode & " does not exist!", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "Barcode Error")
                 Else

@@ -478,15 +478,15 @@ Public Class frmTransfer
             blnCheckBarcodeValid = CheckEAN128BarcodeValid(strBarcodeEAN128)
 
             ' The barcode is validated again here because manual entry and rebuilt scans reach
-            ' this method without the scan-time check. A product counts as missing only when
-            ' GetProductDescription returns the exact text "Not Found".
+            ' this method without the scan-time check. A product counts as missing when
+            ' GetProductDescription returns "".
             If blnCheckBarcodeValid = True Then
                 '---BARCODE VALID---
                 strProductCode = ExtractProductCode(strBarcodeEAN128)
                 lblMsg.Text = "Processing " & strProductCode & " ..."
 
                 '---CHECK PRODUCT CODE---
-                If GetProductDescription(strProductCode) = "Not Found" Then
+                If GetProductDescription(strProductCode) = "" Then
                     '---PRODUCT NOT FOUND---
                     lblMsg.Text = strProductCode & " does not exist!"
                     MsgBox(strProductCode & " does not exist!", MsgBoxStyle.Exclamation, "Barcode Error")
