@@ -81,6 +81,8 @@ Public Class frmTransfer
             txtProductQTY.Text = "1"
 
             '---CHECK BARCODE FORMAT---
+            ' An EAN-13 is taken by its first 12 digits, as Sub Operations does.
+            If Len(strData) = 13 Then strData = Mid(strData, 1, 12)
             intBarcodeLen = Len(strData)
             ' Each branch checks for a repeat against the raw scanned string, not the rebuilt
             ' barcode. Lengths 16 and 36 are rebuilt into a barcode before ProcessData; 44, 45 and
