@@ -917,8 +917,8 @@ Partial Public Class frmSubOperations
                 Dim strProductCode As String
                 strProductCode = ExtractProductCode(strBarcodeEAN128)
                 lblMsg.Text = "Processing " & strProductCode & " ..."
-                ' "Not Found" must match the lookup's missing-product result exactly. Any other
-                ' text is taken as a description and the record is inserted.
+                ' The lookup gives "" for a missing product. Any other text is taken as a
+                ' description and the record is inserted.
                 If GetProductDescription(strProductCode) = "" Then
                     lblMsg.Text = strProductCode & " does not exist!"
                     MsgBox(strProductCode & " does not exist!", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "Barcode Error")
