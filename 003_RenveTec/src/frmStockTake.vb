@@ -981,7 +981,7 @@ Public Class frmStockTake
                                     txtProductCode.Text = CLng(Mid(strCode, 2, 4))
                                     strProductDesc = txtProductCode.Text
                                     sngProductPrice = CSng(Mid(strCode, 7, 5)) / 100
-                                    sngWeight = GetProductPriceByCode(objPackSize)
+                                    sngWeight = GetProductPriceByCode(txtProductCode.Text)
                                     ' Decimal.Divide throws DivideByZeroException when the
                                     ' looked-up price is 0. The Catch below shows the message and
                                     ' nothing is recorded.
@@ -999,7 +999,7 @@ Public Class frmStockTake
                                     txtProductCode.Text = CLng(Mid(strCode, 2, 5))
                                     strProductDesc = txtProductCode.Text
                                     sngProductPrice = CSng(Mid(strCode, 8, 4)) / 100
-                                    sngProductWeight = GetProductPriceByCode(objPackSize)
+                                    sngProductWeight = GetProductPriceByCode(txtProductCode.Text)
                                     txtProductWeight.Text = Format(Decimal.Divide(sngProductPrice, sngProductWeight), "0.000")
                             End Select
                             ' At this point strProductDesc holds the product code set above, not a
@@ -1085,7 +1085,7 @@ Public Class frmStockTake
                                             objPackSize = GetProductBarcodeByProductCode(CLng(Mid(strCode, 2, 4)))
                                             txtProductCode.Text = CLng(Mid(strCode, 2, 4))
                                             sngProductPrice = CSng(Mid(strCode, 7, 5)) / 100
-                                            sngProductWeight = GetProductPriceByCode(objPackSize)
+                                            sngProductWeight = GetProductPriceByCode(txtProductCode.Text)
                                             txtProductWeight.Text = Format(Decimal.Divide(sngProductPrice, sngProductWeight), "0.000")
                                             txtProductQTY.Text = "1"
                                         Case "02CCCCCVPPPP"
@@ -1110,7 +1110,7 @@ Public Class frmStockTake
                                             objPackSize = GetProductBarcodeByProductCode(CLng(Mid(strCode, 2, 5)))
                                             txtProductCode.Text = CLng(Mid(strCode, 2, 5))
                                             sngProductPrice = CSng(Mid(strCode, 8, 4)) / 100
-                                            sngProductWeight = GetProductPriceByCode(objPackSize)
+                                            sngProductWeight = GetProductPriceByCode(txtProductCode.Text)
                                             txtProductWeight.Text = Format(Decimal.Divide(sngProductPrice, sngProductWeight), "0.000")
                                             txtProductQTY.Text = "1"
                                     End Select

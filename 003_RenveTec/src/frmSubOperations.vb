@@ -372,10 +372,11 @@ Partial Public Class frmSubOperations
                     If CheckDuplicatetReadSubOperation(strBarCode) = False Then
                         If CheckEAN128BarcodeValid(strBarCode) = True Then
                             ' The product code is the 12 digits at positions 4-15 and the weight
-                            ' is digits 21-26 in thousandths, so "001250" gives 1.25. CLng drops
-                            ' the leading zeros from the code.
+                            ' is digits 21-26, in thousandths under AI 3103 and in hundredths
+                            ' otherwise, so "001250" gives 1.25 or 12.5. CLng drops the leading
+                            ' zeros from the code.
                             txtProductCode.Text = CLng(Mid(strBarCode, 4, 12))
-                            txtProductWeight.Text = CSng(CSng(Mid(strBarCode, 21, 6)) / 1000)
+                            txtProductWeight.Text = CSng(CSng(Mid(strBarCode, 21, 6)) / If(Mid(strBarCode, 17, 4) = "3103", 1000, 100))
                             strEAN128 = MergeToEANBarcode(txtProductCode.Text, txtProductWeight.Text)
 
                             ' The boxes are cleared before ProcessData because the merged string
