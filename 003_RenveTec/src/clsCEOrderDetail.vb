@@ -15,19 +15,21 @@ Public Class clsCEOrderDetail
         Dim strResult As String = ""
         ' ProductCode is matched with LIKE, so % or _ in the code act as wildcards.
         Dim strQuery As String = "SELECT OrderDetailsItemType FROM OrderDetail WHERE (OrderID = @OrderID) AND (ProductCode LIKE @ProductCode)"
-        Dim cmd As SqlCeCommand = New SqlCeCommand(strQuery, cnn)
+        Using cmd As SqlCeCommand = New SqlCeCommand(strQuery, cnn)
 
         With cmd
             .Parameters.AddWithValue("@OrderID", guidOrderID).Value = guidOrderID
             .Parameters.AddWithValue("@ProductCode", strProductCode).Value = strProductCode
         End With
 
-        Dim drResult As SqlCeDataReader = cmd.ExecuteReader
+        Using drResult As SqlCeDataReader = cmd.ExecuteReader
         ' When several lines match, the last row read wins.
         Do While drResult.Read
             strResult = drResult.Item(0)
         Loop
         drResult.Close()
+        End Using
+        End Using
 
         GetItemType = strResult
 
@@ -41,19 +43,21 @@ Public Class clsCEOrderDetail
 
         Dim guidOrderDetailID As Guid = Nothing
         Dim strQuery As String = "SELECT OrderDetailID FROM OrderDetail WHERE (OrderID = @OrderID) AND (ProductCode LIKE @ProductCode)"
-        Dim cmd As SqlCeCommand = New SqlCeCommand(strQuery, cnn)
+        Using cmd As SqlCeCommand = New SqlCeCommand(strQuery, cnn)
 
         With cmd
             .Parameters.AddWithValue("@OrderID", guidOrderID).Value = guidOrderID
             .Parameters.AddWithValue("@ProductCode", strProductCode).Value = strProductCode
         End With
 
-        Dim drResult As SqlCeDataReader = cmd.ExecuteReader
+        Using drResult As SqlCeDataReader = cmd.ExecuteReader
         ' When several lines match, the last row read wins.
         Do While drResult.Read
             guidOrderDetailID = CType(CType(drResult.Item(0), System.Guid), System.Guid)
         Loop
         drResult.Close()
+        End Using
+        End Using
 
         CheckProductInOrderDetails = guidOrderDetailID
 
@@ -226,17 +230,19 @@ Public Class clsCEOrderDetail
         Try
 
             Dim strCommand As String = "SELECT [OrderDetailID], [OrderID], [ProductCode], [OrderDetailsUnitPrice], [OrderDetailsQTYReceived], [OrderDetailsItemNote], [OrderDetailsQTYWeightReceived], [OrderDetailsQTY], [OrderDetailsItemType], [OrderDetailsItemWeightBase], [OrderDetailsItemPicked], [OrderDetailsItemTax], [OrderDetailDate], [OrderDetailComplete] FROM [OrderDetail] WHERE (OrderID = @OrderID)"
-            Dim sqlCmd As New SqlCeCommand(strCommand, scConnection)
+            Using sqlCmd As New SqlCeCommand(strCommand, scConnection)
 
             With sqlCmd
                 .Parameters.AddWithValue("@OrderID", guidPOID).Value = guidPOID
             End With
 
-            Dim sqlAdapter As New SqlCeDataAdapter(sqlCmd)
+            Using sqlAdapter As New SqlCeDataAdapter(sqlCmd)
             GetDataSet = New DataSet
             ' Fill opens and closes the connection itself if it is closed, so it may be passed in
             ' either state.
             sqlAdapter.Fill(GetDataSet, "OrderDetail")
+            End Using
+            End Using
 
         Catch ex As Exception
             Throw New ApplicationException("clsIXRORIOOrderDetail.GetDataSet: Error retrieving data from table ""OrderDetail"": " & ex.Message, ex)
