@@ -17,19 +17,21 @@ Public Class clsCEProductBarcodes
 
         Using cnn As SqlCeConnection = New SqlCeConnection(strConnectionStringCE)
 
-            Dim cmd As SqlCeCommand = New SqlCeCommand(strQuery, cnn)
+            Using cmd As SqlCeCommand = New SqlCeCommand(strQuery, cnn)
             cnn.Open()
 
             With cmd
                 .Parameters.AddWithValue("@fldProductAltBarcodes", strBarcode).Value = strBarcode
             End With
 
-            Dim drResult As SqlCeDataReader = cmd.ExecuteReader
+            Using drResult As SqlCeDataReader = cmd.ExecuteReader
             ' When a barcode maps to several products, the last row read wins.
             Do While drResult.Read
                 strResult = CStr(drResult.Item(0))
             Loop
             drResult.Close()
+            End Using
+            End Using
 
             ' The second lookup runs only when the barcode was found.
             If Not String.IsNullOrEmpty(strResult) Then
