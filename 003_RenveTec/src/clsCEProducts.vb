@@ -54,7 +54,7 @@ Public Class clsCEProducts
                 Dim sqlcommand1 As New SqlCeCommand(sqlStr, o_sqlCeConnection)
 
                 With sqlcommand1
-                    .Parameters.AddWithValue("@ProductCode", strResult)
+                    .Parameters.AddWithValue("@ProductCode", strEANCode)
                 End With
 
                 Dim reader1 As SqlCeDataReader
@@ -174,6 +174,21 @@ Public Class clsCEProducts
         Dim sqlcommand As SqlCeCommand
         Dim reader As SqlCeDataReader
         Dim strResult As String = ""
+
+        sqlStr = "SELECT fldProductCode FROM ProductBarcodes WHERE fldProductAltBarcodes LIKE @fldProductAltBarcodes"
+        sqlcommand = New SqlCeCommand(sqlStr, SQLCnn)
+
+        With sqlcommand
+            .Parameters.AddWithValue("@fldProductAltBarcodes", strEANCode).Value = strEANCode
+        End With
+
+        reader = sqlcommand.ExecuteReader()
+
+        Do While reader.Read()
+            strResult = reader(0)
+        Loop
+
+        reader.Close()
 
 
         If Not String.IsNullOrEmpty(strResult) Then
@@ -613,7 +628,7 @@ Public Class clsCEProducts
             readerFV.Close()
             ' GetEANCode matches by prefix, so product code "123" can also resolve to the barcode
             ' of "1234".
-            strEANBarcodeCheck = clsCEProducts.GetEANCode(cnn, strProductCode)
+            If blnCheck Then strEANBarcodeCheck = clsCEProducts.GetEANCode(cnn, strProductCode)
         End If
 
 
