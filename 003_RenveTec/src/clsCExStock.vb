@@ -165,9 +165,10 @@ Public Class clsCExStock
         Dim SQLCEDataReader As SqlCeDataReader
         ' TOP(1) without ORDER BY picks any one match when several rows share the order number,
         ' batch and product, so the loop body runs at most once. If that row's StockReceivedDate
-        ' is NULL, CDate throws.
+        ' is NULL, the empty date is returned.
         SQLCECmdSQL = "SELECT  TOP(1) StockReceivedDate FROM xStock WHERE (StockPurchaseOrderNumber = @StockPurchaseOrderNumber) AND (StockBatch = @StockBatch) AND (ProductCode = @ProductCode)"
         SQLCECmd = New SqlCeCommand(SQLCECmdSQL, SQLCEConnection)
+        Using SQLCECmd
         With SQLCECmd
             ' A NULL column never equals a parameter, so rows with NULL in any of these three
             ' columns are never found.
@@ -178,10 +179,13 @@ Public Class clsCExStock
         ' This reader needs an open connection, and errors here reach the caller unwrapped rather
         ' than as ApplicationException.
         SQLCEDataReader = SQLCECmd.ExecuteReader
+        Using SQLCEDataReader
         While SQLCEDataReader.Read
-            ReceivedDate = CDate(SQLCEDataReader(0))
+            If Not SQLCEDataReader.IsDBNull(0) Then ReceivedDate = CDate(SQLCEDataReader(0))
         End While
         SQLCEDataReader.Close()
+        End Using
+        End Using
         Return ReceivedDate
     End Function
     ''' <summary>
