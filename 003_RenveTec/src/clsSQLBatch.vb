@@ -30,7 +30,8 @@ Public Class clsSQLBatch
             .Parameters.AddWithValue("@fldBatchNo", lngBatchNumber)
             ' The description is matched with LIKE, so % and _ in the passed text act as
             ' wildcards. Text without them only matches an identical description.
-            .Parameters.AddWithValue("@fldBatchDescription", strBatchNumber)
+            ' A [ is sent as [[] so that it is matched literally and not as a character class.
+            .Parameters.AddWithValue("@fldBatchDescription", strBatchNumber.Replace("[", "[[]"))
         End With
         '~ Retrieve ID
         drGetID = cmdGetID.ExecuteReader
