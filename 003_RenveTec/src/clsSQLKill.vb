@@ -285,23 +285,23 @@ Public Class clsSQLKill
                          strfldRFID
                     End If
 
-                    ' This parameter and the two bruise parameters that follow take the argument
-                    ' directly, with no Nothing check. A Nothing here is therefore not turned into
-                    ' DBNull.Value as it is for the surrounding string fields. An empty string is
+                    ' This parameter and the two bruise parameters that follow swap Nothing for
+                    ' DBNull.Value in a single expression rather than an If/Else pair, with the
+                    ' same result as for the surrounding string fields. An empty string is
                     ' stored as ''.
                     cmdInsert.Parameters.Add( _
                      "@fldGradeCode", SqlDbType.VarChar).Value = _
-                     strfldGradeCode
+                     If(CObj(strfldGradeCode), DBNull.Value)
 
 
-                    ' Bound directly like the grade code; see the note there about Nothing.
+                    ' Bound like the grade code; see the note there about Nothing.
                     cmdInsert.Parameters.Add( _
                      "@fldBruiseRight", SqlDbType.VarChar).Value = _
-                     strfldBruiseRight
+                     If(CObj(strfldBruiseRight), DBNull.Value)
 
                     cmdInsert.Parameters.Add( _
                      "@fldBruiseLeft", SqlDbType.VarChar).Value = _
-                     strfldBruiseLeft
+                     If(CObj(strfldBruiseLeft), DBNull.Value)
 
 
                     ' Nothing stores NULL, while 0 is a value and stores 0. The same holds for
@@ -1113,20 +1113,20 @@ Public Class clsSQLKill
                          strfldRFID
                     End If
 
-                    ' This parameter and the two bruise parameters that follow are bound with no
-                    ' Nothing check, the same as in the Function.
+                    ' This parameter and the two bruise parameters that follow swap Nothing for
+                    ' DBNull.Value in a single expression, the same as in the Function.
                     cmdInsert.Parameters.Add( _
                      "@fldGradeCode", SqlDbType.VarChar).Value = _
-                     strfldGradeCode
+                     If(CObj(strfldGradeCode), DBNull.Value)
 
 
                     cmdInsert.Parameters.Add( _
                      "@fldBruiseRight", SqlDbType.VarChar).Value = _
-                     strfldBruiseRight
+                     If(CObj(strfldBruiseRight), DBNull.Value)
 
                     cmdInsert.Parameters.Add( _
                      "@fldBruiseLeft", SqlDbType.VarChar).Value = _
-                     strfldBruiseLeft
+                     If(CObj(strfldBruiseLeft), DBNull.Value)
 
 
                     If intfldBodyNo Is Nothing Then
