@@ -23,6 +23,7 @@ Public Class clsSQLReceiveOrder
         End With
 
         dr = cmdGetId.ExecuteReader()
+        Try
         While dr.Read
             guidID = dr("ReceiveOrderID")
             ' Quantity and weight must be non-null in matching rows, because a DBNull cannot be
@@ -30,9 +31,11 @@ Public Class clsSQLReceiveOrder
             decQty = dr("ReceiveOrderQty")
             decWgt = dr("ReceiveOrderWeight")
         End While
+        Finally
         ' The reader must be closed before returning, since the connection cannot run another
         ' command while it is open.
         dr.Close()
+        End Try
         Return guidID
 
     End Function
