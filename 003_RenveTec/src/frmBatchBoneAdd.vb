@@ -72,6 +72,7 @@ Public Class frmBatchBoneAdd
                 Dim strBarcode
                 Dim intLen As Integer
                 strBarcode = Replace(strData, Chr(0), "")
+                strData = CStr(strBarcode)
                 intLen = strData.Length()
 
                 If intLen > 4 Then
@@ -347,8 +348,8 @@ Public Class frmBatchBoneAdd
             If Not m_sdScanner Is Nothing Then m_sdScanner.Enabled = True
             Application.DoEvents()
             ' Each refresh starts a new batch ID and resets the count to 0, so changing the date
-            ' drops any selected batch. Errors in this method are swallowed and leave only the
-            ' prompt cleared.
+            ' drops any selected batch. Errors in this method are shown to the user and the
+            ' prompt is cleared.
             lngBatchID = GetNextBatchID()
             cmbSize.Text = "FULL BODY"
             intBatchCount = 0
@@ -369,7 +370,7 @@ Public Class frmBatchBoneAdd
             Application.DoEvents()
 
         Catch ex As Exception
-
+            If ex.Message <> "" Then MessageBox.Show(ex.Message)
         Finally
             lblPrompt.Text = ""
         End Try
