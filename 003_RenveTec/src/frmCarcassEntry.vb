@@ -46,7 +46,7 @@ Public Class frmCarcassEntry
             cmbSize.Text = "FULL"
 
             m_sdScanner = New ScannerDevice(Me)
-            m_sdScanner.Enabled = True
+            m_sdScanner.Enabled = False
 
             RefreshDataGrid()
 
@@ -109,10 +109,10 @@ Public Class frmCarcassEntry
                 End If
             End If
 
-            m_sdScanner.Enabled = True
-
         Catch ex As Exception
             If ex.Message <> "" Then MessageBox.Show(ex.Message)
+        Finally
+            m_sdScanner.Enabled = True
         End Try
 
     End Sub
@@ -259,6 +259,12 @@ Public Class frmCarcassEntry
                 MsgBox("Invalid Weight!", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "Product Weight Error")
                 txtProductWeight.Text = "Weight"
             Else
+                If txtBodyNo.Text = "" Or txtBodyNo.Text = "Body No" Then
+                    lblMsg.Text = "Invalid Body No!"
+                    MsgBox("Invalid Body No!", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "Body No Error")
+                    Exit Sub
+                End If
+
                 'Check if the body no existed in CarcassEntry table.
                 If CheckCarcassEntryBodyExists(txtBodyNo.Text) Then
                     lblMsg.Text = txtBodyNo.Text & " was already scanned"
