@@ -58,6 +58,8 @@ Public Class frmCheckDelivery
         SqlCeAdapter = New SqlCeDataAdapter(SqlCeCommand)
 
         SqlCeAdapter.Fill(ds, "dsData")
+        SqlCeAdapter.Dispose()
+        SqlCeCommand.Dispose()
         Return ds
 
     End Function
@@ -112,6 +114,7 @@ Public Class frmCheckDelivery
                 DisplayDataGrid(dsData)
             End If
         Catch
+            Throw
         Finally
             cnCE.Close()
             cnCE.Dispose()
@@ -139,7 +142,9 @@ Public Class frmCheckDelivery
             lblMSG.Text = "Downloading Complete..."
             Application.DoEvents()
 
-        Catch
+        Catch ex As Exception
+            lblMSG.Text = "Downloading Failed..."
+            MessageBox.Show(ex.Message)
         Finally
             Cursor.Current = Cursors.Default
 
@@ -153,7 +158,7 @@ Public Class frmCheckDelivery
 
         Try
             cnCE = New SqlCeConnection(strConnectionStringCE)
-            cnCE.Open()
+            If System.IO.File.Exists(strSQLCEDatabase) Then cnCE.Open()
 
             ' This height replaces the designer client size of 294.
             Me.Height = 350
@@ -224,6 +229,7 @@ Public Class frmCheckDelivery
 
         ' Get Current Row
         iRow = Me.dg.CurrentRowIndex
+        If iRow < 0 Then Exit Sub
 
         g_strPONumber = dg.Item(iRow, 1)
         g_guidPurchaseOrderID = dg.Item(iRow, 0)
