@@ -137,7 +137,12 @@ Public Class frmDeliveryAdd
                 cmbSide.Text = ""
 
             Else
+                ' The prompt deactivates the form, and Activated resets size and side.
+                Dim strSize As String = cmbSize.Text
+                Dim strSide As String = cmbSide.Text
                 If MsgBox("Kill No Already Scanned, Are you Sure You Want To Add?", MsgBoxStyle.YesNo, "Data Entry Verification") = MsgBoxResult.Yes Then
+                    cmbSize.Text = strSize
+                    cmbSide.Text = strSide
                     Call AddDelivery()
                     cmbSize.Text = "FULL BODY"
                     cmbSide.Text = ""
@@ -159,6 +164,7 @@ Public Class frmDeliveryAdd
     ''' so their weight must be typed in.
     ''' </summary>
     Private Sub GetCarcassWeight()
+        Try
 
         lblPrompt.Text = "Please wait retreive weight ..."
         lblPrompt.Visible = True
@@ -192,9 +198,15 @@ Public Class frmDeliveryAdd
             End If
 
         End If
-        System.Windows.Forms.Application.DoEvents()
-        lblPrompt.Text = ""
-        lblPrompt.Visible = False
+
+        Catch ex As Exception
+            ' A failed lookup leaves the weight blank so validation reports it.
+            txtWeight.Text = ""
+        Finally
+            System.Windows.Forms.Application.DoEvents()
+            lblPrompt.Text = ""
+            lblPrompt.Visible = False
+        End Try
     End Sub
 
     Private Sub AddDelivery()
@@ -378,9 +390,11 @@ Public Class frmDeliveryAdd
         Try
             Call EnableDeliveryData()
 
-            ' Unlocks the header and starts a new delivery ID. The running count is not reset.
+            ' Unlocks the header and starts a new delivery ID. The running count is reset.
             lngDeliveryID = GetNextDeliveryID()
             txtID.Text = lngDeliveryID
+            intDeliveryCount = 0
+            lblDeliveryCount.Text = intDeliveryCount & vbNewLine & "Records"
 
         Catch ex As Exception
             If ex.Message <> "" Then MessageBox.Show(ex.Message)
