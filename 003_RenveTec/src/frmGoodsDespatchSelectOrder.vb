@@ -54,7 +54,6 @@ Public Class frmGoodsDespatchSelectOrder
             Try
                 btnPick.Enabled = False
                 btnSearch.Enabled = False
-                btnPick.Enabled = True
                 lblPrompt.Text = "Please Wait Downloading Orders ..."
                 ' The download runs on the UI thread, so DoEvents lets the prompt repaint before
                 ' the call blocks.
@@ -269,7 +268,9 @@ Public Class frmGoodsDespatchSelectOrder
             lblPrompt.Text = "Downloading Complete ..."
             Application.DoEvents()
         Catch ex As Exception
-
+            If ex.Message <> "" Then
+                MessageBox.Show(ex.Message)
+            End If
         Finally
             Cursor.Current = Cursors.Default
         End Try
