@@ -3,6 +3,9 @@ Partial Class frmGoodsDespatchedCounts
 #Region "Windows Form Designer generated code "
 	'Form overrides dispose to clean up the component list.
 	Protected Overloads Overrides Sub Dispose(ByVal Disposing As Boolean)
+		If Disposing AndAlso components IsNot Nothing Then
+			components.Dispose()
+		End If
 		MyBase.Dispose(Disposing)
 	End Sub
 	'Required by the Windows Form Designer
