@@ -14,6 +14,8 @@ Public Class frmGoodsDespatchedCounts
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
 
+        Dim blnResult As Boolean = True
+
 
         Try
 
@@ -21,8 +23,6 @@ Public Class frmGoodsDespatchedCounts
             Dim sCommandString As String
             Dim sCountStr As String
             Dim lngSMSCartonCount As Integer
-
-            Dim blnResult As Boolean
 
 
             Try
@@ -39,6 +39,9 @@ Public Class frmGoodsDespatchedCounts
                 Application.DoEvents()
 
                 blnResult = myIXRORIO.ExecuteSQLStatementSMS(sCommandString)
+                If Not blnResult Then
+                    MessageBox.Show("Unable to update counts on order.")
+                End If
 
             Catch ex As Exception
                 If ex.Message <> "" Then
@@ -49,7 +52,7 @@ Public Class frmGoodsDespatchedCounts
 
         Finally
 
-            blnPrompt = True
+            blnPrompt = blnResult
 
             InputPanel1.Enabled = False
             Me.Close()
