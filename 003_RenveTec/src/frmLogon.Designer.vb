@@ -3,6 +3,9 @@ Partial Class frmLogon
     Inherits System.Windows.Forms.Form
 
     Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
         MyBase.Dispose(disposing)
     End Sub
     Friend WithEvents Label1 As System.Windows.Forms.Label
