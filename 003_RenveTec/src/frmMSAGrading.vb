@@ -127,12 +127,13 @@ Public Class frmMSAGrading
                 ' converted to Integer when the arguments are built, so a blank or non-numeric
                 ' value throws and is reported by the Catch below before the web service is
                 ' called. The CheckState converts to True for Checked and for Indeterminate.
-                SaveGradeData(txtKillNumber.Text, txtDNABarcode.Text, txtLoinTemp.Text, txtOSS.Text, txtEMA.Text, txtHumpHeight.Text, cmbMeatColour.Text, _
+                If Not SaveGradeData(txtKillNumber.Text, txtDNABarcode.Text, txtLoinTemp.Text, txtOSS.Text, txtEMA.Text, txtHumpHeight.Text, cmbMeatColour.Text, _
                     txtFatColour.Text, txtPHU.Text, txtAUSMB.Text, txtMB.Text, txtRibFat.Text, txtRib.Text, txtGradeCode.Text, txtHidePullerDamage.Text, _
-                    txtFailMisc.Text, chkFatDist.CheckState, intCurrentOperator)
+                    txtFailMisc.Text, chkFatDist.CheckState, intCurrentOperator) Then Exit Sub
 
                 '---- MSA Grading -----
                 strGradingData = GradeKillNumber(txtKillNumber.Text)
+                btnGradeAndSave.Enabled = False
                 ' The boning group is taken from the grading result, so it must be read after
                 ' GradeKillNumber and before SaveCarcassBoningGroup.
                 txtBoningGroup.Text = GetBoningGroupFromGradingData(strGradingData)
@@ -352,7 +353,7 @@ Public Class frmMSAGrading
                 strMsg = strMsg & "PH Is Not Numeric. "
             Else
                 ' pH has no step test; any value from 5.2 to 7.7 inclusive passes.
-                If CSng(txtPHU.Text) > 7.7 Or CSng(txtPHU.Text) < 5.2 Then
+                If CSng(txtPHU.Text) > 7.7F Or CSng(txtPHU.Text) < 5.2F Then
                     VerifyGradeData = False
 
                     strMsg = strMsg & "PH Is Not Between 5.20 To 7.70. "

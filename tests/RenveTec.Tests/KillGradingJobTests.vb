@@ -89,7 +89,8 @@ Public Class KillGradingJobTests
     ''' <summary>
     ''' Grading On Line: kill 1002 (lot 501) is scanned with its DNA label and graded, which saves its
     ''' MSA data, grader and boning group on the server; kill 1004 has no lot, so it gets group 0 and
-    ''' the missing lot values as ungrade reasons; an OSS that is no multiple of 10 is refused. Get
+    ''' the missing lot values as ungrade reasons, and its pH of 5.2, the lowest allowed, is taken; an
+    ''' OSS that is no multiple of 10 is refused. Get
     ''' reads the saved data back, Count counts the graded carcasses of the kill date, and the lot is
     ''' read and updated from frmMSALot.
     ''' </summary>
@@ -118,12 +119,13 @@ Public Class KillGradingJobTests
 
                 f.txtKillNumber.Text = "1004"
                 FillGrade(f, "DNA1004")
+                f.txtPHU.Text = "5.2"
                 TestSupport.Click(f.btnGradeAndSave)
                 Assert.Equal("0", f.txtBoningGroup.Text)
                 Assert.Equal("Ungrade Reasons: Missing MSABreedPerc MSAHungMethod", f.lblMessage.Text)
 
                 Dim k = TestSupport.ServerRows("IXRORIO", "SELECT fldKillNumber, fldMSADNABarcode, fldMSAOSS, fldMSAPHU, fldMSAGrader, fldMSABoningGroup FROM [KILL] WHERE fldKillNumber IN (1002, 1004) ORDER BY fldKillNumber")
-                Assert.Equal({"1002|DNA1002|150|5.55|G07|" & group, "1004|DNA1004|150|5.55|G07|0"},
+                Assert.Equal({"1002|DNA1002|150|5.55|G07|" & group, "1004|DNA1004|150|5.2|G07|0"},
                              k.Rows.Cast(Of DataRow)().Select(Function(r) Joined(r)).ToArray())
 
                 f.txtKillNumber.Text = "1002"
