@@ -203,7 +203,7 @@ Public Class frmMSAGradingOffLine
             ' Numeric".
             If txtAUSMB.Text = "" Or txtDNABarcode.Text = "" Or txtFatColour.Text = "" Or txtGradeCode.Text = "" Or txtGradeCode.Text = "" Or _
                 txtHumpHeight.Text = "" Or txtKillNumber.Text = "" Or txtLoinTemp.Text = "" Or txtMB.Text = "" Or cmbMeatColour.Text = "" Or _
-                txtOSS.Text = "" Or txtEMA.Text = "" Or txtPHU.Text = "" Or txtRib.Text = "" Or txtRibFat.Text = "" Then
+                txtOSS.Text = "" Or txtEMA.Text = "" Or txtPHU.Text = "" Or txtRib.Text = "" Or txtRibFat.Text = "" Or txtWeight.Text = "" Then
                 VerifyGradeData = False
 
                 strMessage &= "Some Fields Are Empty. "
@@ -213,6 +213,12 @@ Public Class frmMSAGradingOffLine
                 VerifyGradeData = False
 
                 strMessage &= "Kill Number Is Not Numeric. "
+            End If
+
+            If Not IsNumeric(txtWeight.Text) Then
+                VerifyGradeData = False
+
+                strMessage &= "Weight Is Not Numeric. "
             End If
 
             If Not IsNumeric(txtLoinTemp.Text) Then
@@ -308,7 +314,7 @@ Public Class frmMSAGradingOffLine
                 strMessage &= "PH Is Not Numeric. "
             Else
                 ' Both bounds are inclusive.
-                If CSng(txtPHU.Text) > 7.7 Or CSng(txtPHU.Text) < 5.2 Then
+                If CDbl(txtPHU.Text) > 7.7 Or CDbl(txtPHU.Text) < 5.2 Then
                     VerifyGradeData = False
 
                     strMessage &= "PH Is Not Between 5.20 To 7.70. "
