@@ -53,7 +53,7 @@ Public Class frmMSALot
 
             ' The reply is one comma-separated line in this order: breed %, HGP, rinse, milk-fed
             ' vealer, hung style, saleyard. A reply with fewer than six parts throws, and the
-            ' caller shows that message.
+            ' message is shown below.
             strLotDataPartsFromWebService = Split(strLotDataFromWebService, ",")
             'changed breeds to percentage
             txtBreedPercentage.Text = strLotDataPartsFromWebService(0)
@@ -65,7 +65,7 @@ Public Class frmMSALot
             txtHungStyle.Text = strLotDataPartsFromWebService(4)
             chkSaleYard.Checked = CBool(strLotDataPartsFromWebService(5))
 
-        Catch SqlCEException As System.Data.SqlServerCe.SqlCeException
+        Catch SqlCEException As System.Exception
             ' Error number 5 is reported as a lost connection.
             Select Case Err.Number
                 Case Is = 5
@@ -92,9 +92,11 @@ Public Class frmMSALot
             Application.DoEvents()
 
             'changed breeds to breed %
-            SaveLotData(lngSelectedLotID, txtBreedPercentage.Text, txtHungStyle.Text, chkHGP.Checked, chkRinseFlush.Checked, chkMilkFedVealer.Checked, chkSaleYard.Checked)
-
-            lblPrompt.Text = "Lot Data updated Successfully."
+            If SaveLotData(lngSelectedLotID, txtBreedPercentage.Text, txtHungStyle.Text, chkHGP.Checked, chkRinseFlush.Checked, chkMilkFedVealer.Checked, chkSaleYard.Checked) Then
+                lblPrompt.Text = "Lot Data updated Successfully."
+            Else
+                lblPrompt.Text = "Lot Data Did Not Updated Successfully !!!"
+            End If
 
         Catch sqlExcept As System.Data.SqlServerCe.SqlCeException
             If Not sqlExcept.Message = "" Then
@@ -128,6 +130,7 @@ Public Class frmMSALot
             ' CInt rounds half to even, so "62.5" is sent as 62 and "63.5" as 64. Empty or
             ' non-numeric text throws and is reported here.
             blnUpdated = myWebServices.SaveLotMSAData(lngLotID, CInt(strBreedPercentage), blnHGPStatus, blnRinseFlush, blnMilkFedVealer, strHungMethode, blnSaleYard)
+            Return blnUpdated
 
         Catch SqlCEException As System.Exception
             Select Case Err.Number
