@@ -35,6 +35,7 @@ Public Class frmMainMenu
             g_guidPurchaseOrderID = Nothing
             Dim frmReceiving_SelectSupplier = New frmReceiving_SelectSupplier
             frmReceiving_SelectSupplier.ShowDialog()
+            frmReceiving_SelectSupplier.Dispose()
             If g_guidPurchaseOrderID <> Nothing Then
                 Dim frmReceivingByPO As Form
                 If strEnableReceiveBatch Then
@@ -44,6 +45,7 @@ Public Class frmMainMenu
                 End If
 
                 frmReceivingByPO.ShowDialog()
+                frmReceivingByPO.Dispose()
             Else
                 Exit While
             End If
