@@ -14,14 +14,14 @@ Public Class frmMaintenance
             prbMain.Visible = True
             lblProgress.Visible = True
 
+            ' The form is disabled before the steps because DoEvents keeps pumping messages, and a
+            ' second click would otherwise start the download again.
+            Call DisableAllControls()
             ' Lets the prompt and bar that were just made visible paint before the long work
             ' starts.
             Application.DoEvents()
             DelaymSeconds(100)
             UpdateProgressBar(0, "")
-            ' The form is disabled before the steps because DoEvents keeps pumping messages, and a
-            ' second click would otherwise start the download again.
-            Call DisableAllControls()
 
             ' VB "/" gives 100/15 = 6.67, and assigning that back to Integer rounds, so each step
             ' adds 7: 7, 14, 21 up to 91 at the last download.
