@@ -33,7 +33,7 @@ Public Class frmOrder
 
             VerifyData = True
 
-        Catch ex As SqlCeException
+        Catch ex As Exception
             If Not ex.Message = "" Then
                 MessageBox.Show(ex.Message)
             End If
@@ -54,7 +54,7 @@ Public Class frmOrder
             Dim strSQL As String
 
             ' Empty the list before it is rebound to the new search result.
-            cmbCustomer.Items.Clear()
+            cmbCustomer.DataSource = Nothing
 
             ' The search text goes through SqlEscapeString because it is placed inside a quoted
             ' SQL literal.
@@ -103,7 +103,7 @@ Public Class frmOrder
 
         Try
 
-            txtID.Text = GetNextOrderID().ToString
+            txtID.Text = ""
             ' Both dates start at today.
             dtpDate.Text = Format(Date.Now, "dd/MM/yyyy")
             dtpCheckout.Text = Format(Date.Now, "dd/MM/yyyy")
@@ -186,6 +186,7 @@ Public Class frmOrder
         Try
             Dim MyData As DataSet
             Dim strSQL, strCompany As String
+            Dim objCompanyID As Object
 
             strSQL = "SELECT * FROM Orders WHERE fldOrderID = " & lngCurrentOrderID
             MyData = SQLCEReturnDataSet(strSQL)
@@ -198,7 +199,8 @@ Public Class frmOrder
                 txtNote.Text = MyData.Tables(0).Rows(0).Item("fldOrderOrderNote").ToString()
                 txtOrderNo.Text = MyData.Tables(0).Rows(0).Item("fldOrderNo").ToString()
                 txtSearch.Text = ""
-                strCompany = GetCompanyName(CLng(MyData.Tables(0).Rows(0).Item("fldCompanyID")))
+                objCompanyID = MyData.Tables(0).Rows(0).Item("fldCompanyID")
+                strCompany = GetCompanyName(CLng(objCompanyID))
 
 
                 ' txtSearch was cleared above, so this LIKE matches every company and the combo
@@ -209,7 +211,7 @@ Public Class frmOrder
                 cmbCustomer.DataSource = MyData.Tables(0)
                 cmbCustomer.DisplayMember = "fldCompanyName"
                 cmbCustomer.ValueMember = "fldCompanyID"
-                cmbCustomer.SelectedValue = (MyData.Tables(0).Rows(0).Item("fldCompanyID"))
+                cmbCustomer.SelectedValue = objCompanyID
                 cmbCustomer.SelectedItem = strCompany
                 cmbCustomer.Text = strCompany
 

@@ -243,12 +243,14 @@ Public Class OrderDespatchJobTests
         End Try
     End Sub
 
-    ''' <summary>Add, customer search, Save, then Products: scans, a refused weight, and brisket entered at 2.4 kg.</summary>
+    ''' <summary>Add, Clear, the customer searched twice, Save, then Products: scans, a refused weight, and brisket entered at 2.4 kg.</summary>
     Private Shared Sub NewOrder(view As frmOrdersView, orderNo As String, customer As String, ParamArray scans() As String)
         TestSupport.Click(view.btnAddNew)
         Dim o As frmOrder = Application.OpenForms.OfType(Of frmOrder)().Single()
+        TestSupport.Click(o.btnClear)
         o.txtOrderNo.Text = orderNo
         o.txtSearch.Text = customer
+        TestSupport.Click(o.btnSearch)
         TestSupport.Click(o.btnSearch)
         TestSupport.Click(o.btnSave)
         TestSupport.Click(o.btnProducts)
