@@ -4,6 +4,9 @@ Partial Class frmOrderDetailsCounts
 
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
         MyBase.Dispose(disposing)
     End Sub
     Friend WithEvents txtCartonCount As System.Windows.Forms.TextBox
