@@ -14,7 +14,7 @@ Public Class frmOrderDetailsCounts
                 Exit Sub
             End If
 
-            If CSng(Me.txtCartonCount.Text) = 0 Then
+            If CInt(CSng(Me.txtCartonCount.Text)) = 0 Then
                 Me.lblPrompt.Text = "Qty cannot be 0, Try Again."
                 Exit Sub
             End If
