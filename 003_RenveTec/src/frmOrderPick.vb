@@ -193,6 +193,9 @@ Public Class frmOrderPick
                 End Select
             End If
         Catch ex As System.Exception
+            If ex.Message <> "" Then
+                MessageBox.Show(ex.Message)
+            End If
         End Try
     End Sub
 
@@ -482,7 +485,9 @@ Public Class frmOrderPick
                 End If
             Next intRowCount
 
-            dgStock.Select(intRowCount)
+            If intRowCount < dgStock.VisibleRowCount Then
+                dgStock.Select(intRowCount)
+            End If
         Catch ex As System.Exception
             If ex.Message <> "" Then
                 MessageBox.Show(ex.Message)
