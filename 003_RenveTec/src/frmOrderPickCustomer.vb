@@ -204,7 +204,9 @@ Partial Public Class frmOrderPickCustomer
 
 
         Catch ex As Exception
-
+            If ex.Message <> "" Then
+                MessageBox.Show(ex.Message)
+            End If
         End Try
     End Sub
 
@@ -249,7 +251,7 @@ Partial Public Class frmOrderPickCustomer
 
     Private Sub btnStart_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnStart.Click
         ' Enable the scanner
-        m_sdScanner.Enabled = True
+        If Not m_sdScanner Is Nothing Then m_sdScanner.Enabled = True
         Try
             'Start
             InputPanel1.Enabled = False
@@ -277,7 +279,7 @@ Partial Public Class frmOrderPickCustomer
 
     Private Sub btnEnd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEnd.Click
         ' Disable the scanner
-        m_sdScanner.Enabled = False
+        If Not m_sdScanner Is Nothing Then m_sdScanner.Enabled = False
         ChangeButtonStatus()
         RefreshDataGrid()
         InputPanel1.Enabled = False
@@ -475,15 +477,15 @@ Partial Public Class frmOrderPickCustomer
 
             Dim intCount As Integer
 
-            ' Only visible rows are searched; with no match intCount ends one past the last
-            ' visible row.
-            For intCount = 0 To dgStock.VisibleRowCount - 1
+            ' All bound rows are searched; with no match nothing is selected.
+            Dim intRows As Integer = CType(dgStock.DataSource, DataTable).Rows.Count
+            For intCount = 0 To intRows - 1
                 If CType(dgStock(intCount, 0), String) = strProductDesc Then
                     Exit For
                 End If
             Next intCount
 
-            dgStock.Select(intCount)
+            If intCount < intRows Then dgStock.Select(intCount)
 
         Catch ex As Exception
             If ex.Message <> "" Then
