@@ -27,6 +27,7 @@ Public Class frmOrdersView
 #Region " Private Sub btnUploadOrder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUploadOrder.Click "
 
     Private Sub btnUploadOrder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUploadOrder.Click
+        Dim blnUploaded As Boolean = False
         Try
             If MessageBox.Show("Are you sure you want to Upload Mobile Order?", "Upload Mobile Orders", MessageBoxButtons.OKCancel, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.OK Then
                 DisableControls()
@@ -35,6 +36,7 @@ Public Class frmOrdersView
                 Application.DoEvents()
                 btnUploadOrder.Enabled = False
                 Call UploadNewOrdersWS()
+                blnUploaded = True
                 RefreshDataGrid()
                 lblMsg.Text = "Uploading Mobile Order Completed"
                 btnUploadOrder.Enabled = True
@@ -46,9 +48,8 @@ Public Class frmOrdersView
         Finally
             btnUploadOrder.Enabled = True
             EnableControls()
-            ' Runs in Finally, so the form closes whether the upload was confirmed, cancelled or
-            ' failed.
-            Me.Close()
+            ' The form closes only after a confirmed upload has completed.
+            If blnUploaded Then Me.Close()
         End Try
     End Sub
 
