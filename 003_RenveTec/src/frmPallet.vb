@@ -135,7 +135,7 @@ Public Class frmPallet
                 btnEnd.Enabled = False
                 txtSerialNo.Enabled = False
                 txtPalletNo.Enabled = False
-                btnGet.Enabled = True
+                btnGet.Enabled = False
                 btnSet.Enabled = False
                 txtPalletNo.Enabled = False
                 txtSerialNo.Enabled = False
@@ -166,13 +166,19 @@ Public Class frmPallet
                 " WHERE fldTransactionID = " & txtSerialNo.Text)
 
                 ' The serial's product code and net weight are merged into an EAN barcode. That
-                ' barcode goes through ProcessData, so a typed serial is validated and stored the
-                ' same way as a scan.
+                ' barcode is checked against the pallet records and goes through ProcessData, so a
+                ' typed serial is validated and stored the same way as a scan.
                 If ds.Tables(0).Rows.Count > 0 Then
                     EANCode = MergeToEANBarcode2(CStr(ds.Tables(0).Rows(0)("fldProductCode")), _
                         CStr(ds.Tables(0).Rows(0)("fldTransactionNetWeight")), _
                         txtSerialNo.Text)
-                    ProcessData(CStr(EANCode))
+                    If CheckDuplicatetReadPallet(CStr(EANCode)) Then
+                        lblMsg.Text = "Previously Scanned!"
+                        MsgBox("Barcode has been scanned!", _
+                            MsgBoxStyle.Exclamation, "Barcode Error")
+                    Else
+                        ProcessData(CStr(EANCode))
+                    End If
                 Else
                     MsgBox("Invalid Serial No!, " & _
                     "Serial No Does Not Exists.", _
@@ -285,7 +291,7 @@ Public Class frmPallet
             ' Upload returns the form to the same idle state as load. That leaves btnStart
             ' enabled, so the next Start click toggles into scanning correctly. Resetting btnSet
             ' to "Set" stops the next upload from reusing this pallet number.
-            btnUpload.Enabled = True
+            btnUpload.Enabled = False
             btnStart.Enabled = True
             btnEnd.Enabled = False
             btnGet.Enabled = False

@@ -98,7 +98,7 @@ Public Class LogonPalletCarcassJobTests
     End Sub
 
     ''' <summary>
-    ''' A carton scanned and two got by serial, one deleted, uploaded as a new pallet with its
+    ''' A carton scanned and two got by serial (a serial typed again is refused), one deleted, uploaded as a new pallet with its
     ''' totals; then a further carton set onto that existing pallet.
     ''' </summary>
     <Fact>
@@ -121,6 +121,12 @@ Public Class LogonPalletCarcassJobTests
                 f.txtSerialNo.Text = serial
                 TestSupport.Click(f.btnGet)
             Next
+            Assert.Equal({94201L, 94202L, 94203L}, LocalPalletSerials())
+            f.txtSerialNo.Text = "94202"
+            Using d As New DialogAnswerer(DialogResult.OK)
+                TestSupport.Click(f.btnGet)
+                Assert.Equal({"Barcode has been scanned!"}, d.Texts.ToArray())
+            End Using
             Assert.Equal({94201L, 94202L, 94203L}, LocalPalletSerials())
             Dim row As Integer = Enumerable.Range(0, 3).First(Function(i) CLng(f.dgPallet.Item(i, 0)) = 94203)
             f.dgPallet.CurrentCell = New DataGridCell(row, 0)
