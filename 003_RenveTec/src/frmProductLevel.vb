@@ -126,6 +126,10 @@ Public Class frmProductLevel
                                         " WHERE (fldProductCode = '" & SqlEscapeString(txtProductCode.Text) & "')"
 
                         blnUpdate = wsProductTemp.ExecuteSQLStatement(strSQL)
+                        If Not blnUpdate Then
+                            MsgBox("Product update failed!", MsgBoxStyle.Exclamation, "Update Error")
+                            Exit Sub
+                        End If
                         DelaymSeconds(10)
 
                         blnUpdate = UpdateIXRORIOLog( _
@@ -137,6 +141,8 @@ Public Class frmProductLevel
                                                 txtProductWeight.Text & " KG) TO " & _
                                                 txtProductLevelNew.Text & " LVL (" & _
                                                 txtProductWeightNew.Text & " KG)")
+                    Case Else
+                        Exit Sub
                 End Select
 
                 'clear all fields after update
@@ -640,6 +646,9 @@ Public Class frmProductLevel
                                     txtProductWeight.Text = CStr(Format(objPrice / nProductPrice, "0.000"))
 
                             End Select
+                            strBarcodeNoLead12Digits = MergeToEANBarcode(txtProductCode.Text, txtProductWeight.Text)
+                            InsertScanRecord(strBarcodeNoLead12Digits, 0, 1)
+                            ProcessData(strBarcodeNoLead12Digits)
                         Else
                             txtProductCode.Text = CStr(CLng(Mid(strData, 1, 12)))
 
@@ -898,7 +907,11 @@ Public Class frmProductLevel
 #End Region
 
     Private Sub btnCopy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCopy.Click
-        txtProductLevelNew.Text = dgStock.Item(0, 1)
-        txtProductWeightNew.Text = dgStock.Item(0, 2)
+        Try
+            txtProductLevelNew.Text = dgStock.Item(0, 1)
+            txtProductWeightNew.Text = dgStock.Item(0, 2)
+        Catch ex As Exception
+            If ex.Message <> "" Then MessageBox.Show(ex.Message)
+        End Try
     End Sub
 End Class
