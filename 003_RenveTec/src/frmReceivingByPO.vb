@@ -253,8 +253,8 @@ Public Class frmReceivingByPO
     Private Sub RefreshDataGrid()
         Dim dsDataWindow As New DataSet
         Dim p_strSqlQuery As String
-        Dim ComPassWord As SqlCeCommand
-        Dim DaPassword As SqlCeDataAdapter
+        Dim ComPassWord As SqlCeCommand = Nothing
+        Dim DaPassword As SqlCeDataAdapter = Nothing
         Try
             p_strSqlQuery = "SELECT OrderDetail.ProductCode, Products.ProductDescription, OrderDetail.OrderDetailsQTY, OrderDetail.OrderDetailsQTYReceived, OrderDetail.OrderDetailsQTYWeightReceived FROM OrderDetail INNER JOIN Products ON OrderDetail.ProductCode = Products.ProductCode WHERE (OrderDetail.OrderID = @OrderID) ORDER BY OrderDetail.ProductCode"
             ComPassWord = New SqlCeCommand(p_strSqlQuery, m_SQLCEConnection)
@@ -276,6 +276,9 @@ Public Class frmReceivingByPO
             End If
         Catch ex As Exception
             If ex.Message <> "" Then MessageBox.Show(ex.Message)
+        Finally
+            If Not DaPassword Is Nothing Then DaPassword.Dispose()
+            If Not ComPassWord Is Nothing Then ComPassWord.Dispose()
         End Try
 
     End Sub
@@ -350,7 +353,7 @@ Public Class frmReceivingByPO
                 strProductCodeEAN = clsGS1.GetGTinCode(strData, blnGS1, 12)
                 strScannedItem = strData
             Else
-                drScannedItem = m_dsScannedItem.Tables(0).Select("Code LIKE '" & strData.ToString & "'")
+                drScannedItem = m_dsScannedItem.Tables(0).Select("Code = '" & strData.ToString.Replace("'", "''") & "'")
                 If drScannedItem Is Nothing Then
                     MessageBox.Show(strData.ToString & vbCrLf & "Barcode already scanned.")
                     Exit Sub
@@ -482,7 +485,7 @@ Public Class frmReceivingByPO
         Dim guidCode As Object
 
         strDescription = Trim(Replace(lblDescription.Text, "Desc: ", ""))
-        If String.IsNullOrEmpty(txtProductLevel.Text) Or String.IsNullOrEmpty(txtProductWeight.Text) Then
+        If Not IsNumeric(txtProductLevel.Text) Or Not IsNumeric(txtProductWeight.Text) Then
             MessageBox.Show("Qty and Wgt have to be numeric. Check your values", "Incorrect Data Format", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
             Exit Sub
         End If
