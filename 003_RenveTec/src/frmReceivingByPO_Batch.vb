@@ -60,6 +60,10 @@ Public Class frmReceivingByPO_Batch
             m_sdScanner.Dispose()
             m_sdScanner = Nothing
         End If
+        If Not m_SQLCEConnection Is Nothing Then
+            m_SQLCEConnection.Dispose()
+            m_SQLCEConnection = Nothing
+        End If
     End Sub
 #End Region
 
@@ -176,6 +180,7 @@ Public Class frmReceivingByPO_Batch
         txtProductWeight.Text = ""
 
         lblMsg.Text = "Saved..."
+        lblMsg.Refresh()
         System.Threading.Thread.Sleep(1000)
         lblMsg.Text = ""
 
@@ -221,8 +226,8 @@ Public Class frmReceivingByPO_Batch
                 lblMsg.Text = "Please wait..."
                 System.Windows.Forms.Application.DoEvents()
 
-                ' If any transfer throws, the rest are skipped and Me.Close is not reached because
-                ' the Catch is empty, so the form stays open.
+                ' If any transfer throws, the rest are skipped and Me.Close is not reached; the
+                ' error is shown and the form stays open.
                 clsSQLServer.UploadPurchaseOrderReceived()
                 clsSQLServer.DownloadPurchaseOrders("%", False)
                 clsSQLServer.DownloadOrderItems(Nothing, False)
@@ -233,6 +238,7 @@ Public Class frmReceivingByPO_Batch
             Me.Close()
 
         Catch ex As Exception
+            If ex.Message <> "" Then MessageBox.Show(ex.Message)
         Finally
             ' Restored even when an upload fails.
             Cursor.Current = Cursors.Default
@@ -282,8 +288,8 @@ Public Class frmReceivingByPO_Batch
 
 #Region " RefreshDataGrid "
     Private Sub RefreshDataGrid()
-        Dim cmdSelect As SqlCeCommand
-        Dim dapSelect As SqlCeDataAdapter
+        Dim cmdSelect As SqlCeCommand = Nothing
+        Dim dapSelect As SqlCeDataAdapter = Nothing
         Dim strSelectData As String
         Dim dsScan As New DataSet
 
@@ -318,6 +324,8 @@ Public Class frmReceivingByPO_Batch
         Catch ex As Exception
             If ex.Message <> "" Then MessageBox.Show(ex.Message)
         Finally
+            If Not dapSelect Is Nothing Then dapSelect.Dispose()
+            If Not cmdSelect Is Nothing Then cmdSelect.Dispose()
         End Try
 
     End Sub
@@ -388,7 +396,7 @@ Public Class frmReceivingByPO_Batch
                 ' Only codes of 34 or more characters are checked against this session's scans.
                 ' Doubling the quotes keeps the filter expression valid when the barcode contains
                 ' one.
-                drTemp = m_dsScannedItem.Tables(0).Select("Code LIKE '" & Replace(strData.ToString, "'", "''") & "'")
+                drTemp = m_dsScannedItem.Tables(0).Select("Code = '" & Replace(strData.ToString, "'", "''") & "'")
                 If drTemp Is Nothing Then
                     MessageBox.Show(strData.ToString & vbCrLf & "Barcode already scanned.")
                     Exit Sub
@@ -480,6 +488,7 @@ Public Class frmReceivingByPO_Batch
                     If String.IsNullOrEmpty(strDate) Then
                         Dim frm As New frmBatchNumberEntry
                         frm.ShowDialog()
+                        frm.Dispose()
 
                         ' Leaving the batch dialog empty gives today's date as the batch, in
                         ' yyyyMMdd form, so the parse below always has a value.
