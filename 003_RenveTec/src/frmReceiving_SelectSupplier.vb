@@ -23,7 +23,6 @@ Private WithEvents m_sdScanner As ScannerDevice
 
         Try
             SQLCECon = New SqlCeConnection(strConnectionStringCE)
-            SQLCECon.Open()
 
             Me.Height = 350
             ' Row height scales with the screen; a factor of 2 gives 60 pixels.
@@ -35,6 +34,7 @@ Private WithEvents m_sdScanner As ScannerDevice
                 MsgBox("Database not found!" & vbCrLf & "Exit Program ...", MsgBoxStyle.Critical Or MsgBoxStyle.OkOnly, "Database Lose")
             Else
                 lblMSG.Text = "Select Supplier, then press upload."
+                SQLCECon.Open()
                 Populate_cmbSupplier(SQLCECon)
                 RefreshDataGrid()
             End If
@@ -173,6 +173,7 @@ Private WithEvents m_sdScanner As ScannerDevice
             DisplayDataGrid(ds)
 
         Catch ex As Exception
+            Throw
 
         Finally
 
@@ -208,6 +209,7 @@ Private WithEvents m_sdScanner As ScannerDevice
         Dim intPointer As Integer
 
         intPointer = dg.CurrentRowIndex
+        If intPointer < 0 Then Exit Sub
         ' Column indexes follow the SELECT in GetDataset: 0 is PurchaseOrderID, 1 is
         ' PurchaseOrderNumber. Reordering that query breaks both reads here.
         g_strPONumber = CType(dg.Item(intPointer, 1), String)
@@ -284,6 +286,7 @@ Private WithEvents m_sdScanner As ScannerDevice
             Application.DoEvents()
 
         Catch ex As Exception
+            If ex.Message <> "" Then MessageBox.Show(ex.Message)
 
         Finally
             Cursor.Current = Cursors.Default
