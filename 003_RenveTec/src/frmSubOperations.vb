@@ -87,7 +87,7 @@ Partial Public Class frmSubOperations
     End Sub
     ''' <summary>
     ''' Decodes one scan into product code, weight and quantity, then stores it through ProcessData.
-    ''' Any exception ends this scan without a message, and the connection is always closed in
+    ''' Any exception ends this scan with its message shown, and the connection is always closed in
     ''' Finally.
     ''' </summary>
     Private Sub ProcessBarcodeRead(ByVal strScannedData As String)
@@ -126,7 +126,7 @@ Partial Public Class frmSubOperations
 
             ' The quantity comes from the raw scan, not the cleaned string, so group separators
             ' are still there for the GS1 section lookup. CInt turns "0005" into 5. A non-numeric
-            ' section throws and ends this scan silently.
+            ' section throws and ends this scan with a message.
             strReadQTY = clsGS1.GetBarcodeSection(strScannedData, clsGS1.GS1Identifier.QTY)
             If String.IsNullOrEmpty(strReadQTY) Then
                 txtProductQTY.Text = "1"
@@ -529,7 +529,9 @@ Partial Public Class frmSubOperations
             End Select
 
         Catch ex As Exception
-
+            If ex.Message <> "" Then
+                MessageBox.Show(ex.Message)
+            End If
         Finally
             'Clean up
             existedconnection.Close()
