@@ -15,8 +15,8 @@ Module mdlGeneralSQLCE
     End Function
 
     Public Function SqlEscapeStringLike(ByVal strString As String) As String
-        ' Also doubles percent signs, for example "50%" becomes "50%%".
-        Return strString.Replace("'", "''").Replace("%", "%%")
+        ' Also brackets percent signs so they match literally, for example "50%" becomes "50[%]".
+        Return strString.Replace("'", "''").Replace("%", "[%]")
     End Function
 
     ''' <summary>
@@ -177,7 +177,7 @@ Module mdlGeneralSQLCE
         Catch EX As SqlCeException
             If EX.Message <> "" Then MessageBox.Show(EX.Message)
         Finally
-            sceEngine.Dispose()
+            If sceEngine IsNot Nothing Then sceEngine.Dispose()
         End Try
     End Sub
 
@@ -202,7 +202,7 @@ Module mdlGeneralSQLCE
         Catch EX As Exception
             If EX.Message <> "" Then MessageBox.Show(EX.Message)
         Finally
-            sdqAdapter.Dispose()
+            If sdqAdapter IsNot Nothing Then sdqAdapter.Dispose()
             scConnection.Close()
             scConnection.Dispose()
         End Try
