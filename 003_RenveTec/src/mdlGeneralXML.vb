@@ -20,7 +20,7 @@ Module mdlGeneralXML
         Try
             If File.Exists(XMLFilePath) Then
                 Dim dstReturn As DataSet = New DataSet
-                Dim fsXMLFile As FileStream = New FileStream(XMLFilePath, FileMode.Open)
+                Using fsXMLFile As FileStream = New FileStream(XMLFilePath, FileMode.Open)
                 Dim xmlReader As XmlTextReader = New XmlTextReader(fsXMLFile)
                 ' No resolver, so DTDs and external entities are not fetched while reading.
                 xmlReader.XmlResolver = Nothing
@@ -29,6 +29,7 @@ Module mdlGeneralXML
                 dstData = dstReturn
                 xmlReader.Close()
                 fsXMLFile.Close()
+                End Using
             End If
         Catch EX As Exception
             If EX.Message <> "" Then MessageBox.Show(EX.Message)
