@@ -217,16 +217,17 @@ Partial Module mdlIXRORIOWinCETerminal
         Try
             ' This stays the result if a later step throws.
             GetPalletProductCode = ""
-            ' GROUP BY yields one row per distinct barcode; only the first row returned is used.
+            ' GROUP BY yields one row per distinct barcode; a single row means a single product.
             strSQL = "SELECT fldProductEANBarcode FROM Pallet GROUP BY fldProductEANBarcode"
             dsPallet = SQLCEReturnDataSet(strSQL)
 
-            If dsPallet.Tables(0).Rows.Count > 0 Then
+            If dsPallet.Tables(0).Rows.Count = 1 Then
                 ' CLng throws on a non-numeric barcode, and the function then returns an empty
                 ' string.
                 GetPalletProductCode = GetProductCodeByEANBarcode(CLng(dsPallet.Tables(0).Rows(0).Item(0)))
-            Else
-                ' An empty Pallet table gives this fixed code, not an empty string.
+            ElseIf dsPallet.Tables(0).Rows.Count > 1 Then
+                ' More than one distinct barcode gives this fixed code; an empty Pallet table
+                ' returns an empty string.
                 GetPalletProductCode = "PALLET-MIX"
             End If
         Catch ex As Exception
