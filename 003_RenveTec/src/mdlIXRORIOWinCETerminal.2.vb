@@ -25,9 +25,9 @@ Partial Module mdlIXRORIOWinCETerminal
             Dim pcswebservice As New IXRORIO.IXRORIOWebServices
             pcswebservice.Url = strIXRORIOWebServicesURL
 
-            SQLCEDeleteTableRecords("PalletLocation", strConnectionStringCE)
             strQueryString = "SELECT fldPalletLocationID, fldPalletLocationDescription FROM PalletLocation WHERE (fldPalletLocationActive = 1)"
             dsSQLData = pcswebservice.GetDataSet2(strQueryString)
+            SQLCEDeleteTableRecords("PalletLocation", strConnectionStringCE)
             DelaymSeconds(intmSecWSDelay)
             InsertPalletLocationToTable(dsSQLData)
         Catch ex As Exception
@@ -46,9 +46,9 @@ Partial Module mdlIXRORIOWinCETerminal
             Dim pcswebservice As New IXRORIO.IXRORIOWebServices
             pcswebservice.Url = strIXRORIOWebServicesURL
 
-            SQLCEDeleteTableRecords("Suppliers", strConnectionStringCE)
             strQueryString = "SELECT fldSupplierCode, fldSupplierName FROM dbo.Supplier WHERE (fldSupplierActive = 1)"
             dsSQLData = pcswebservice.GetDataSet2(strQueryString)
+            SQLCEDeleteTableRecords("Suppliers", strConnectionStringCE)
             DelaymSeconds(intmSecWSDelay)
             InsertSuppliersToTable(dsSQLData)
         Catch ex As Exception
@@ -67,9 +67,9 @@ Partial Module mdlIXRORIOWinCETerminal
             Dim pcswebservice As New IXRORIO.IXRORIOWebServices
             pcswebservice.Url = strIXRORIOWebServicesURL
 
-            SQLCEDeleteTableRecords("Size", strConnectionStringCE)
             strQueryString = "SELECT fldSizeID, fldSizeDescription FROM Size"
             dsSQLData = pcswebservice.GetDataSet2(strQueryString)
+            SQLCEDeleteTableRecords("Size", strConnectionStringCE)
             DelaymSeconds(intmSecWSDelay)
             InsertSizeToTable(dsSQLData)
         Catch ex As Exception
@@ -210,33 +210,33 @@ Partial Module mdlIXRORIOWinCETerminal
             Dim pcswebservice As New IXRORIO.IXRORIOWebServices
             pcswebservice.Url = strIXRORIOWebServicesURL
 
-            SQLCEDeleteTableRecords("MSAADJDAYS", strConnectionStringCE)
             strQueryString = "SELECT * FROM MSAADJDAYS"
             dsSQLData = pcswebservice.GetDataSet2(strQueryString)
+            SQLCEDeleteTableRecords("MSAADJDAYS", strConnectionStringCE)
             DelaymSeconds(intmSecWSDelay)
             InsertMSAADJDAYSToTable(dsSQLData)
 
-            SQLCEDeleteTableRecords("MSABONING", strConnectionStringCE)
             strQueryString = "SELECT * FROM MSABONING"
             dsSQLData = pcswebservice.GetDataSet2(strQueryString)
+            SQLCEDeleteTableRecords("MSABONING", strConnectionStringCE)
             DelaymSeconds(intmSecWSDelay)
             InsertMSABONINGToTable(dsSQLData)
 
-            SQLCEDeleteTableRecords("MSABoningData", strConnectionStringCE)
             strQueryString = "SELECT * FROM MSABoningData"
             dsSQLData = pcswebservice.GetDataSet2(strQueryString)
+            SQLCEDeleteTableRecords("MSABoningData", strConnectionStringCE)
             DelaymSeconds(intmSecWSDelay)
             InsertMSABoningDataToTable(dsSQLData)
 
-            SQLCEDeleteTableRecords("MSAMUSCLE", strConnectionStringCE)
             strQueryString = "SELECT * FROM MSAMUSCLE"
             dsSQLData = pcswebservice.GetDataSet2(strQueryString)
+            SQLCEDeleteTableRecords("MSAMUSCLE", strConnectionStringCE)
             DelaymSeconds(intmSecWSDelay)
             InsertMSAMUSCLEToTable(dsSQLData)
 
-            SQLCEDeleteTableRecords("MSAUOSS", strConnectionStringCE)
             strQueryString = "SELECT * FROM MSAUOSS"
             dsSQLData = pcswebservice.GetDataSet2(strQueryString)
+            SQLCEDeleteTableRecords("MSAUOSS", strConnectionStringCE)
             DelaymSeconds(intmSecWSDelay)
             InsertMSAUOSSToTable(dsSQLData)
         Catch ex As Exception
@@ -291,7 +291,7 @@ Partial Module mdlIXRORIOWinCETerminal
 
             booTemp = pcswebservice.VerifyLotData(lngLotID)
             DelaymSeconds(intmSecWSDelay)
-        Catch ex As SqlCeException
+        Catch ex As Exception
             Select Case Err.Number
                 Case 5
                     MessageBox.Show("Wireless Connection or Web Service Server Not Available." & vbCrLf & _
