@@ -56,7 +56,7 @@ Partial Module mdlIXRORIOWinCETerminal
                 intSQLCount = intSQLCount - 1
 
                 If intSQLCount = 0 Then
-                    objIXRORIOWebService.ExecuteSQLStatement(strWSSQL)
+                    If objIXRORIOWebService.ExecuteSQLStatement(strWSSQL) = False Then blnError = True
                     DelaymSeconds(10)
                     intSQLCount = intSubmitSQLRecordCount
                     strWSSQL = ""
@@ -64,10 +64,8 @@ Partial Module mdlIXRORIOWinCETerminal
 
             Next
 
-            objIXRORIOWebService.ExecuteSQLStatement(strWSSQL)
+            If objIXRORIOWebService.ExecuteSQLStatement(strWSSQL) = False And strWSSQL <> "" Then blnError = True
             DelaymSeconds(10)
-
-            blnError = False
 
             If blnError = False Then
                 SQLCEDeleteTableRecords("Batch", strConnectionStringCE)
@@ -194,6 +192,7 @@ Partial Module mdlIXRORIOWinCETerminal
                 FormatSQLNumber(objRSOrderControls.Tables(0).Rows(intCompID).Item("TotalWeight")) & ")"
 
                 blnresulting = IXRORIOWebService.ExecuteSQLStatement(strWSSQL)
+                If blnresulting = False Then blnError = True
                 DelaymSeconds(10)
 
             Next
@@ -311,6 +310,7 @@ Partial Module mdlIXRORIOWinCETerminal
 
                 For intCompID = 0 To objRSGoodsDespatched.Tables(0).Rows.Count - 1
 
+                    strWsSQL = ""
                     If objRSGoodsDespatched.Tables(0).Rows(intCompID).Item("fldProductWeightBase") = True Then
                         If objRSGoodsDespatched.Tables(0).Rows(intCompID).Item("fldWeight") > 0 Then
                             If CSng(objRSGoodsDespatched.Tables(0).Rows(intCompID).Item("fldPicked")) = _
@@ -355,8 +355,10 @@ Partial Module mdlIXRORIOWinCETerminal
                         End If
                     End If
 
-                    blnresulting = IXRORIOWebService.ExecuteSQLStatementSMS(strWsSQL)
-                    DelaymSeconds(10)
+                    If strWsSQL <> "" Then
+                        blnresulting = IXRORIOWebService.ExecuteSQLStatementSMS(strWsSQL)
+                        DelaymSeconds(10)
+                    End If
 
                     If Not IsDBNull(objRSGoodsDespatched.Tables(0).Rows(intCompID).Item("fldProductReplaceEANBarcode")) Then
 
@@ -374,7 +376,7 @@ Partial Module mdlIXRORIOWinCETerminal
 
                     End If
 
-                    If InStr(UCase(objRSGoodsDespatched.Tables(0).Rows(intCompID).Item("fldOrderItemNote")), UCase("Product UnAvailable")) > 0 Then
+                    If InStr(UCase(objRSGoodsDespatched.Tables(0).Rows(intCompID).Item("fldOrderItemNote").ToString), UCase("Product UnAvailable")) > 0 Then
 
                         strWsSQL = "UPDATE OrdersDetails SET ProductPick = 1 WHERE " & _
                         "(OrderID = " & lngSelectedOrderID & " AND ProductID = " & _
@@ -403,6 +405,7 @@ Partial Module mdlIXRORIOWinCETerminal
 
                 If CheckGoodsDespatchedComplete() = True Then
                     strWsSQL = "UPDATE Orders SET OrderInactive = 1, OrderReady = 1, OrderHalfPackaged = 0 WHERE (OrderID = " & lngSelectedOrderID & ")"
+                    blnresulting = IXRORIOWebService.ExecuteSQLStatementSMS(strWsSQL)
                 Else
 
                     If MsgBox("Is the Order Picking Completed ?", _
