@@ -52,7 +52,7 @@ Partial Module mdlIXRORIOWinCETerminal
 
             dsRecords = ws.GetDataSet2(strSQL)
             Call DelaymSeconds(intmSecWSDelay)
-            If dsRecords.Tables(0).Rows.Count > 0 Then GetLastPalletID = dsRecords.Tables(0).Rows(0)("MaxPallet")
+            If dsRecords.Tables(0).Rows.Count > 0 AndAlso IsDBNull(dsRecords.Tables(0).Rows(0)("MaxPallet")) = False Then GetLastPalletID = dsRecords.Tables(0).Rows(0)("MaxPallet")
         Catch myError As Exception
             blnError = True
             If myError.Message <> "" Then MessageBox.Show(myError.Message)
@@ -257,6 +257,7 @@ Partial Module mdlIXRORIOWinCETerminal
             blnError = True
             If myError.Message <> "" Then MessageBox.Show(myError.Message)
         Finally
+            If cnRenveTec IsNot Nothing Then cnRenveTec.Dispose()
         End Try
 
     End Sub
@@ -298,12 +299,11 @@ Partial Module mdlIXRORIOWinCETerminal
                 ws.ExecuteSQLStatement(strSQL)
             Next
 
+            blnError = False
             Call DelaymSeconds(intmSecWSDelay)
             CalcPalletTotals(lngCurrentPalletId) ' recalculate the PAllet
             Call DelaymSeconds(intmSecWSDelay)
             PrintPalletLabel(lngCurrentPalletId)
-
-            blnError = False
 
             If blnError = False Then Call SQLCEDeleteTableRecords("Pallet", strConnectionStringCE)
 
