@@ -23,6 +23,7 @@ Partial Module mdlIXRORIOWinCETerminal
 
 
             Dim strSQLUpload As String
+            Dim strUploadedKillNumbers As String = ""
 
             Dim objPCSWS As New IXRORIO.IXRORIOWebServices
             objPCSWS.Url = strIXRORIOWebServicesURL
@@ -61,6 +62,8 @@ Partial Module mdlIXRORIOWinCETerminal
                         "fldMSAGrader = '" & Replace(ds.Tables(0).Rows(lngRowCount - 1)("fldMSAGrader").ToString(), "'", "''") & "' " & _
                         "WHERE (fldKillNumber = " & SQLNumber(ds.Tables(0).Rows(lngRowCount - 1)("fldKillNumber")) & ")"
 
+                    strUploadedKillNumbers = strUploadedKillNumbers & "," & SQLNumber(ds.Tables(0).Rows(lngRowCount - 1)("fldKillNumber"))
+
                     intRecordCount = intRecordCount - 1
                 End If
 
@@ -80,8 +83,8 @@ Partial Module mdlIXRORIOWinCETerminal
 
             blnError = False
 
-            If blnError = False Then
-                SQLCEDeleteTableRecords("GradeData", strConnectionStringCE)
+            If blnError = False And strUploadedKillNumbers <> "" Then
+                SQLCEExecuteSQLStatement("DELETE FROM GradeData WHERE fldKillNumber IN (" & Mid(strUploadedKillNumbers, 2) & ")", strConnectionStringCE)
             End If
 
         Catch ex As Exception
@@ -98,6 +101,7 @@ Partial Module mdlIXRORIOWinCETerminal
     End Sub
 
     Private Function SQLNumber(ByVal value As Object) As String
+        If IsDBNull(value) Then Return "NULL"
         Return Convert.ToDecimal(value, CultureInfo.InvariantCulture).ToString(CultureInfo.InvariantCulture)
     End Function
 
