@@ -110,7 +110,7 @@ Partial Module mdlIXRORIOWinCETerminal
             Dim lngCurTickCount As Long
 
             lngCurTickCount = System.Environment.TickCount
-            Do While ((lngCurTickCount + lngmSeconds) > System.Environment.TickCount) 'Wait until the given milliseconds have passed
+            Do While (((CLng(System.Environment.TickCount) - lngCurTickCount + 4294967296L) Mod 4294967296L) < lngmSeconds) 'Wait until the given milliseconds have passed
                 System.Windows.Forms.Application.DoEvents()
             Loop
 
@@ -136,6 +136,7 @@ Partial Module mdlIXRORIOWinCETerminal
             strSQLStatement = "INSERT INTO LOG (fldLogDescription, fldLogTypeID ,fldOperatorCode, fldLogDateTime) " & _
             "VALUES ('" & Replace(strDescription, "'", "''") & "', " & intType & " ," & intOperator & ",GETDATE())"
             blnResult = objIXRORIOWebServices.ExecuteSQLStatement(strSQLStatement)
+            UpdateIXRORIOLog = blnResult
             Call mdlIXRORIOWinCETerminal.DelaymSeconds(10)
 
         Catch ex As Exception
