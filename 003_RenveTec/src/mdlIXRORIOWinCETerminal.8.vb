@@ -451,8 +451,8 @@ Module mdlIXRORIOWinCETerminal
 
 
     ''' <summary>
-    ''' Adds one product with Quantity and Weight starting at zero. A SqlCeException is caught
-    ''' without any message, so a failed insert is invisible to both the caller and the user.
+    ''' Adds one product with Quantity and Weight starting at zero. A SqlCeException is shown to
+    ''' the user and otherwise dropped, so the caller cannot tell whether the row was added.
     ''' </summary>
     Public Sub InsertNewProduct(ByVal strNewProductBarcode As String, ByVal strNewProductCode As String, ByVal strNewProductDescription As String, ByVal sngProductPrice As Single, ByVal strCustomerCode As String)
 
@@ -483,6 +483,7 @@ Module mdlIXRORIOWinCETerminal
             result = cmd.ExecuteNonQuery()
 
         Catch SQLExcep As SqlServerCe.SqlCeException
+            If SQLExcep.Message <> "" Then MessageBox.Show(SQLExcep.Message)
 
         Finally
             ' Close runs even when Open failed. A new connection is built from
@@ -494,7 +495,7 @@ Module mdlIXRORIOWinCETerminal
     End Sub
 
     ''' <summary>
-    ''' Unlike InsertNewProduct, this shows a SqlCeException to the user. Either way nothing is
+    ''' Like InsertNewProduct, this shows a SqlCeException to the user. Nothing is
     ''' returned, so the caller cannot tell whether the row was added.
     ''' </summary>
     Public Sub InsertNewDryGood(ByVal strNewDryGoodCode As String, ByVal strNewDryGoodDescription As String, ByVal sngDryGoodPrice As Single)
