@@ -229,6 +229,7 @@ Partial Module mdlIXRORIOWinCETerminal
         Dim colReturn As Object
 
         strProductBarcode = ExtractProductCode(strEAN128Barcode)
+        blnBasedWeight = (sngWeight > 0)
 
         ' Whether a row exists for this product and order decides between adding to it and
         ' inserting a new one.
