@@ -206,7 +206,7 @@ Partial Module mdlIXRORIOWinCETerminal
                 Else
                     strCurrentOrderNote &= " SERIAL NO: " & strProductSerial
                 End If
-                UpdateOrder(lngSelectedOrderID, strEAN128Barcode, strSelectedProductType, intQty, ExtractWeight(strEAN128Barcode), strCurrentOrderNote)
+                UpdateOrder(lngOrderID, strEAN128Barcode, strSelectedProductType, intQty, ExtractWeight(strEAN128Barcode), strCurrentOrderNote)
                 InsertScanRecord(strEAN128Barcode)
                 ProcessOrder = True
             End If
@@ -365,14 +365,15 @@ Partial Module mdlIXRORIOWinCETerminal
             ws = New IXRORIO.IXRORIOWebServices
             ws.Url = strIXRORIOWebServicesURL
 
-            SQLCEDeleteTableRecords("Products", strConnectionStringCE)
-
             strSQLStatement = "SELECT fldProductCode, fldProductEANBarcode, " & _
                                     "fldProductDescription, fldProductPrice, " & _
                                     "fldProductCustCode, fldProductGrade " & _
                                     "FROM PRODUCT " & _
                                     "WHERE fldProductActive = 1"
             ds = ws.GetDataSet2(strSQLStatement)
+
+            SQLCEDeleteTableRecords("Products", strConnectionStringCE)
+
             Call DelaymSeconds(intmSecWSDelay)
             Call InsertProductsToTable(ds)
         Catch ex As Exception
