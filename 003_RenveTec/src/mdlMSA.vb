@@ -90,6 +90,7 @@ Module mdlMSA
                     "WHERE ([Lot].fldLotID = " & lngLotID & ")"
 
             SQLCEExecuteSQLStatement(strSQL, strConnectionString)
+            UpdaeLotMSAData = True
 
         Catch ex As Exception
             Dim lngError As Integer
@@ -138,6 +139,7 @@ Module mdlMSA
                     "WHERE (GradeData.fldKillNumber = " & lngKillNumber & ")"
 
             SQLCEExecuteSQLStatement(strSQL, strConnectionString)
+            UpdateKillMSAData = True
 
         Catch ex As Exception
             Dim lngError As Integer
@@ -706,10 +708,11 @@ Module mdlMSA
                 If UCase(CStr(varMFV)) = "Y" Then dblMuscleScore(intCut - 1) = dblMuscleScore(intCut - 1) + dblMFVY(intCut - 1)
 
                 'marbling above 500 is compressed
-                If varUmb > 500 Then varUmb = 600 - (100 * Math.Exp(-0.01 * (varUmb - 500)))
+                Dim dblUmbC As Double = varUmb
+                If dblUmbC > 500 Then dblUmbC = 600 - (100 * Math.Exp(-0.01 * (dblUmbC - 500)))
                 ' Marbling is measured from 260. For example, a value of 400 adds 140 times the
                 ' cut's UMB coefficient.
-                dblMBYadj = dblUMBY(intCut - 1) * (varUmb - 260)
+                dblMBYadj = dblUMBY(intCut - 1) * (dblUmbC - 260)
                 dblMuscleScore(intCut - 1) = dblMuscleScore(intCut - 1) + dblMBYadj
 
                 ' The EPBI-derived value lowers every cut in proportion to the cut's EPBI
@@ -1111,8 +1114,9 @@ SkipTmScales:
                 If UCase(CStr(vMFV)) = "Y" Then dblMuscleScore(intCut - 1) = dblMuscleScore(intCut - 1) + dblMFVY(intCut - 1)
 
                 'marbling above 500 is compressed
-                If vUmb > 500 Then vUmb = 600 - (100 * Math.Exp(-0.01 * (vUmb - 500)))
-                dblMBYadj = dblUMBY(intCut - 1) * (vUmb - 260)
+                Dim dblUmbC As Double = vUmb
+                If dblUmbC > 500 Then dblUmbC = 600 - (100 * Math.Exp(-0.01 * (dblUmbC - 500)))
+                dblMBYadj = dblUMBY(intCut - 1) * (dblUmbC - 260)
                 dblMuscleScore(intCut - 1) = dblMuscleScore(intCut - 1) + dblMBYadj
 
                 cutBaseScore = -dblmyCMRD * dblEPBIY(intCut - 1)
