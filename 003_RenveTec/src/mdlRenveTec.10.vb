@@ -9,7 +9,7 @@ Partial Module mdlRenveTec
     ''' </summary>
     Public Sub UpdateOrder(ByVal lngOrderID As Long, ByVal strEAN128Barcode As String, ByVal strProductType As String, ByVal intQuantity As Integer, ByVal sngWeight As Single, ByVal strNote As String)
         Dim connIXRORIO As New SqlCeConnection(strConnectionStringCE)
-        Dim objCommand As SqlCeCommand
+        Dim objCommand As SqlCeCommand = Nothing
         Dim strSQL As String = ""
         Dim strProductEANBarcode As Long
         Dim strProcuctCode As String
@@ -59,7 +59,7 @@ Partial Module mdlRenveTec
                 End If
 
                 'update weight and the quantity
-                strSQL = "UPDATE OrdersDetails SET fldWeight = " & (sngWeight + sngWeightTmp) & ", fldQty = " & (intQuantity + intQuantityTmp) & ", fldOrderItemNote = '" & SqlEscapeString(strNote) & "' WHERE fldProductEANBarcode = " & CLng(strProcuctCode) & " AND fldOrderID = " & lngOrderID
+                strSQL = "UPDATE OrdersDetails SET fldWeight = " & (sngWeight + sngWeightTmp).ToString(System.Globalization.CultureInfo.InvariantCulture) & ", fldQty = " & (intQuantity + intQuantityTmp).ToString(System.Globalization.CultureInfo.InvariantCulture) & ", fldOrderItemNote = '" & SqlEscapeString(strNote) & "' WHERE fldProductEANBarcode = " & CLng(strProcuctCode) & " AND fldOrderID = " & lngOrderID
             Else
                 'insert record into order details table
                 If strProductType = "" Then
@@ -67,7 +67,7 @@ Partial Module mdlRenveTec
                     ' keeps whatever type the row already has.
                     strProductType = "Carton"
                 End If
-                strSQL = "INSERT INTO OrdersDetails (fldOrderID,fldProductEANBarcode,fldProductType,fldProductWeightBase,fldOrderItemNote,fldWeight,fldQty) VALUES(" & lngOrderID & ", " & CLng(strProcuctCode) & ", '" & SqlEscapeString(strProductType) & "', " & IIf(bolWB = True, "1", "0") & ", '" & SqlEscapeString(strNote) & "', " & sngWeight & ", " & intQuantity & ")"
+                strSQL = "INSERT INTO OrdersDetails (fldOrderID,fldProductEANBarcode,fldProductType,fldProductWeightBase,fldOrderItemNote,fldWeight,fldQty) VALUES(" & lngOrderID & ", " & CLng(strProcuctCode) & ", '" & SqlEscapeString(strProductType) & "', " & IIf(bolWB = True, "1", "0") & ", '" & SqlEscapeString(strNote) & "', " & sngWeight.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & intQuantity & ")"
             End If
             ' The connection is opened only once the statement is built. The reads above do not
             ' use it.
@@ -82,6 +82,7 @@ Partial Module mdlRenveTec
             End If
         Finally
             ' This runs whether the insert or update succeeded or failed.
+            If objCommand IsNot Nothing Then objCommand.Dispose()
             connIXRORIO.Close()
         End Try
     End Sub
