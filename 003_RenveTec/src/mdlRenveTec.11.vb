@@ -414,8 +414,8 @@ Partial Module mdlRenveTec
             'Create a SqlCeCommand object to insert a row.
             strCommand = "INSERT INTO CarcassEntry (fldBodyNo, fldWeight, fldSize) VALUES('" & _
                          SqlEscapeString(strBodyNo) & "', " & _
-                         sngWeight & ", " & _
-                         sngSize & _
+                         sngWeight.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
+                         sngSize.ToString(System.Globalization.CultureInfo.InvariantCulture) & _
                          ")"
 
 
@@ -464,8 +464,8 @@ Partial Module mdlRenveTec
             "fldWeight, fldQuantity, fldProductTypeID, fldTransactionID, fldOperatorCode) VALUES('" & _
             SqlEscapeString(strScannedBarcode) & "', " & _
             lngEANBarcode & ", " & _
-            sngWeight & ", " & _
-            sngQTY & ", " & _
+            sngWeight.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
+            sngQTY.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
             intProductTypeID & ", " & _
             lngTransactionID & ", " & _
             intOperatorCode & _
@@ -512,8 +512,8 @@ Partial Module mdlRenveTec
             strCommand = "INSERT INTO ScannedDryGoods (fldOrderNo, fldDryGoodCode, " & _
             "fldQuantity, fldWeight, fldOperatorCode, fldInOut) VALUES('" & SqlEscapeString(strOrderNo) & "', '" & _
             SqlEscapeString(strScannedBarcode) & "', " & _
-            sngQuantity.ToString & ", " & _
-            sngWeight.ToString & ", " & _
+            sngQuantity.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
+            sngWeight.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
             intOperatorCode.ToString & _
             ", " & CStr(IIf(blnInOut, 1, 0)) & ")"
 
