@@ -248,7 +248,7 @@ Partial Module mdlRenveTec
                 'Store the row count in case we want to show the user the number of records
                 rows = dsScans.Tables("dsScans").Rows.Count
 
-                If rows = 1 Then
+                If rows >= 1 Then
                     ' A record was found, so return True
                     CheckCarcassEntryBodyExists = True
                 Else
@@ -308,7 +308,7 @@ Partial Module mdlRenveTec
                 'Store the row count in case we want to show the user the number of records
                 rows = dsScans.Tables("dsScans").Rows.Count
 
-                If rows = 1 Then
+                If rows >= 1 Then
                     ' A record was found, so return True
                     CheckDuplicatetReadSubOperation = True
                 Else
@@ -368,7 +368,7 @@ Partial Module mdlRenveTec
                 'Store the row count in case we want to show the user the number of records
                 rows = dsScans.Tables("dsScans").Rows.Count
 
-                If rows = 1 Then
+                If rows >= 1 Then
                     ' A record was found, so return True
                     CheckDuplicatetReadPallet = True
                 Else
