@@ -61,9 +61,9 @@ Partial Module mdlRenveTec
             If File.Exists(strSQLCEDatabase) Then
                 cnProducts = New SqlCeConnection(strConnectionStringCE)
                 cnProducts.Open()
-                ' Level 0, or any level above intmSecWSDelay, reads Price. Levels 1 to 10 read the
+                ' Level 0, or any level above 10, reads Price. Levels 1 to 10 read the
                 ' column named PriceRetail plus the level, so level 3 reads PriceRetail3.
-                If intLevel = 0 Or intLevel > intmSecWSDelay Then
+                If intLevel = 0 Or intLevel > 10 Then
                     strSelect = "SELECT Price FROM Products WHERE ProductCode = '" & SqlEscapeString(strProductCode) & "'"
                 Else
                     strSelect = "SELECT PriceRetail" & intLevel.ToString _
