@@ -76,9 +76,9 @@ Partial Module mdlRenveTec
         Try
             Dim dsOperators As New DataSet
 
-            SQLCEDeleteTableRecords("Operator", strConnectionStringCE)
             Dim strSQLSelect As String = "SELECT fldOperatorCode, fldOperatorName, fldOperatorPassword, fldOperatorMSAGraderCode, fldOperatorMaster FROM dbo.OPERATOR WHERE (fldOperatorActive = 1)"
             dsOperators = clsSQLServer.GetDataSetIXRORIO_SQL(strSQLSelect)
+            SQLCEDeleteTableRecords("Operator", strConnectionStringCE)
             DelaymSeconds(intmSecWSDelay)
             InsertOperatorsToTable(dsOperators)
         Catch ex As Exception
@@ -139,7 +139,7 @@ Partial Module mdlRenveTec
             VerifyMSALotData = IXRORIOWebServices.VerifyLotData(lngLotID)
             DelaymSeconds(intmSecWSDelay)
 
-        Catch ex As SqlCeException
+        Catch ex As Exception
             Select Case Err.Number
             Case 5
                 MessageBox.Show("Wireless Connection or Web Service Server Not Available." & vbCrLf &
@@ -315,16 +315,14 @@ Partial Module mdlRenveTec
 
                 intcommittmentCount -= 1
                 If intcommittmentCount = 0 Then
-                    wStockTake.ExecuteSQLStatement(strSQL)
+                    If Not wStockTake.ExecuteSQLStatement(strSQL) Then blnError = True
                     DelaymSeconds(intmSecWSDelay)
                     intcommittmentCount = intSubmitSQLRecordCount
                     strSQL = ""
                 End If
             Next
-            wStockTake.ExecuteSQLStatement(strSQL)
+            If Not wStockTake.ExecuteSQLStatement(strSQL) And strSQL <> "" Then blnError = True
             DelaymSeconds(intmSecWSDelay)
-
-            blnError = False
 
             If Not blnError Then ' If No Upload Errors
                 SQLCEDeleteTableRecords("ScannedRecords", strConnectionStringCE)
@@ -478,16 +476,14 @@ Partial Module mdlRenveTec
 
                 intcommittmentCount -= 1
                 If intcommittmentCount = 0 Then
-                    IXRORIOWebServices.ExecuteSQLStatement(strSQL)
+                    If Not IXRORIOWebServices.ExecuteSQLStatement(strSQL) Then blnError = True
                     DelaymSeconds(intmSecWSDelay)
                     intcommittmentCount = intSubmitSQLRecordCount
                     strSQL = ""
                 End If
             Next
-            IXRORIOWebServices.ExecuteSQLStatement(strSQL)
+            If Not IXRORIOWebServices.ExecuteSQLStatement(strSQL) And strSQL <> "" Then blnError = True
             DelaymSeconds(intmSecWSDelay)
-
-            blnError = False
 
             If Not blnError Then ' If No Upload Errors
                 SQLCEDeleteTableRecords("CarcassEntry", strConnectionStringCE)
