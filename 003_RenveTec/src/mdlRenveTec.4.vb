@@ -239,7 +239,7 @@ Partial Module mdlRenveTec
                 'Update Records If False & Reset Submit Counter
                 If intSubmitCount = 0 Then
                     'Submit Updates To Host
-                    WSPCS.ExecuteSQLStatement(strMessage)
+                    If Not WSPCS.ExecuteSQLStatement(strMessage) Then blnError = True
 
                     'Allow Web Service To Complete
                     DelaymSeconds(intmSecWSDelay)
@@ -254,13 +254,12 @@ Partial Module mdlRenveTec
             Next i
 
             'Submit Updates To Host
-            WSPCS.ExecuteSQLStatement(strMessage)
+            If Not WSPCS.ExecuteSQLStatement(strMessage) And strMessage <> "" Then blnError = True
 
             'Allow Web Service To Complete
             DelaymSeconds(intmSecWSDelay)
 
             'Error Handler
-            blnError = False
 
             'Clear Picks Table 
             If blnError = False Then Call SQLCEDeleteTableRecords("ScannedDryGoods", strConnectionStringCE)
@@ -312,6 +311,10 @@ Partial Module mdlRenveTec
             'Insert New Pallet ID
             If lngPalletNo = 0 Then
                 intNewPallet = InsertNewPallet(strPalletProductCode, sngPalletGross, sngPalletNetWeight)
+                If intNewPallet = 0 Then
+                    blnError = True
+                    Exit Sub
+                End If
             Else
                 intNewPallet = lngPalletNo
             End If
@@ -475,6 +478,10 @@ Partial Module mdlRenveTec
                         SqlEscapeString(dsData.Tables(0).Rows(i).Item("fldSide")) & "')"
 
                     blnResult = WSPCS.ExecuteSQLStatement(strSQL)
+                    If Not blnResult Then
+                        blnError = True
+                        Exit Sub
+                    End If
 
                     ' Wait briefly so WS doesn't get spammed.
                     Call DelaymSeconds(10)
@@ -617,6 +624,7 @@ Partial Module mdlRenveTec
         Dim i As Long
 
         Dim intSubmitCount As Integer
+        Dim colUploadedKillNumbers As New List(Of Object)
         Dim WSPCS As IXRORIO.IXRORIOWebServices
 
         Try
@@ -671,11 +679,12 @@ Partial Module mdlRenveTec
                  "WHERE (fldKillNumber = " & dsData.Tables(0).Rows(CInt(i))("fldKillNumber") & ")"
                     'Decrement Submit Counter
                     intSubmitCount = intSubmitCount - 1
+                    colUploadedKillNumbers.Add(dsData.Tables(0).Rows(CInt(i))("fldKillNumber"))
                 End If
                 'Update Records If False & Reset Submit Counter
                 If intSubmitCount = 0 Then
                     'Submit Updates To Host
-                    WSPCS.ExecuteSQLStatement(strMessage)
+                    If Not WSPCS.ExecuteSQLStatement(strMessage) Then blnError = True
 
                     'Allow Web Service To Complete
                     DelaymSeconds(intmSecWSDelay)
@@ -689,16 +698,26 @@ Partial Module mdlRenveTec
                 End If
             Next i
             'Submit Updates To Host
-            WSPCS.ExecuteSQLStatement(strMessage)
+            If Not WSPCS.ExecuteSQLStatement(strMessage) And strMessage <> "" Then blnError = True
 
             'Allow Web Service To Complete
             DelaymSeconds(intmSecWSDelay)
 
             'Error Handler
-            blnError = False
 
             'Clear Grade Data Table 
-            If blnError = False Then Call SQLCEDeleteTableRecords("GradeData", strConnectionStringCE)
+            If blnError = False Then
+                ' Only the rows sent are cleared; a carcass the server does not hold yet keeps its row.
+                Using cnGradeData As New SqlCeConnection(strConnectionStringCE)
+                    cnGradeData.Open()
+                    For Each objKillNumber As Object In colUploadedKillNumbers
+                        Using cmdDelete As New SqlCeCommand("DELETE FROM GradeData WHERE fldKillNumber = @fldKillNumber", cnGradeData)
+                            cmdDelete.Parameters.AddWithValue("@fldKillNumber", objKillNumber)
+                            cmdDelete.ExecuteNonQuery()
+                        End Using
+                    Next
+                End Using
+            End If
 
 
         Catch ex As Exception

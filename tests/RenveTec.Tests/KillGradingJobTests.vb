@@ -271,8 +271,8 @@ Public Class KillGradingJobTests
 
     ''' <summary>
     ''' Upload Grading (main-menu button, after logging on): the local grades of kill 1003, which the
-    ''' server holds, update its KILL row; the grade of kill 9201, unknown to the server, is dropped;
-    ''' the local GradeData is emptied. A cancelled confirmation uploads nothing.
+    ''' server holds, update its KILL row and leave GradeData; the grade of kill 9201, unknown to the
+    ''' server, is not sent and stays. A cancelled confirmation uploads nothing.
     ''' </summary>
     <Fact>
     Public Sub UploadGradingUpdatesTheKillRowsOfKnownCarcasses()
@@ -308,7 +308,7 @@ Public Class KillGradingJobTests
         Dim k = TestSupport.ServerRows("IXRORIO", "SELECT fldMSADNABarcode, fldMSAOSS, fldMSAMeatColour, fldMSAPHU, fldMSAMB, fldMSARib, fldMSAGrader FROM [KILL] WHERE fldKillNumber = 1003")
         Assert.Equal("DNA1003|170|1B|5.62|410|11|G07", Joined(k.Rows(0)))
         Assert.Empty(TestSupport.ServerRows("IXRORIO", "SELECT * FROM [KILL] WHERE fldKillNumber = 9201").Rows)
-        Assert.Empty(TestSupport.LocalRows("SELECT * FROM GradeData").Rows)
+        Assert.Equal(9201L, CLng(TestSupport.LocalRows("SELECT fldKillNumber FROM GradeData").Rows.Cast(Of DataRow)().Single()(0)))
     End Sub
 
     ''' <summary>
