@@ -619,6 +619,9 @@ Partial Module mdlRenveTec
                 ElseIf lngLen = 2 Then
                     'One hundred grams
                     TempWeightText = strProductWeight.Remove(TempWeight, 3) & Mid(strProductWeight, TempWeight + 2, 2)
+                ElseIf lngLen = 3 Then
+                    'Grams, kept to two decimals as AI 3102 carries
+                    TempWeightText = strProductWeight.Remove(TempWeight, 4) & Mid(strProductWeight, TempWeight + 2, 2)
                 End If
             End If
             Do While Len(TempWeightText) < 6
