@@ -583,11 +583,15 @@ Partial Module mdlRenveTec
         Try
 
             Dim lngCurrentTickcount As Long
+            Dim lngElapsed As Long
 
             lngCurrentTickcount = Environment.TickCount()
+            lngElapsed = 0
 
-            While lngCurrentTickcount + lngmSeconds > Environment.TickCount
+            While lngElapsed < lngmSeconds
                 Application.DoEvents()
+                System.Threading.Thread.Sleep(10)
+                lngElapsed = (CLng(Environment.TickCount) - lngCurrentTickcount) And &HFFFFFFFFL
             End While
 
         Catch ex As Exception
