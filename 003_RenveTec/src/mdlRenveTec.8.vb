@@ -382,7 +382,7 @@ Partial Module mdlRenveTec
                      "@PriceRetail1, @PriceRetail2, @PriceRetail3, @PriceRetail4, @PriceRetail5, " & _
                      "@PriceRetail6, @PriceRetail7, @PriceRetail8, @PriceRetail9, @PriceRetail10, @ProductFixWgt)"
 
-            Dim cmdNewProduct As New SqlCeCommand(strSQL, SQLCnn)
+            Using cmdNewProduct As New SqlCeCommand(strSQL, SQLCnn)
             cmdNewProduct.Parameters.Add(New SqlCeParameter("@ProductBarcode", strNewProductBarcode))
             cmdNewProduct.Parameters.Add(New SqlCeParameter("@ProductCode", strNewProductCode))
             cmdNewProduct.Parameters.Add(New SqlCeParameter("@ProductDescription", strNewProductDescription))
@@ -403,6 +403,7 @@ Partial Module mdlRenveTec
             ' The fixed weight is passed as Decimal, while all prices are passed as Single.
             cmdNewProduct.Parameters.Add(New SqlCeParameter("@ProductFixWgt", decFixWgt))
             Dim intResult As Object = cmdNewProduct.ExecuteNonQuery
+            End Using
         Catch SQLExp As SqlCeException
             If SQLExp.Message <> "" Then
                 MessageBox.Show(SQLExp.Message)
@@ -429,13 +430,14 @@ Partial Module mdlRenveTec
             Dim strSQL As String
             strSQL = "INSERT INTO DryGoods " & _
                      "(fldDryGoodCode, fldDryGoodDescription, fldDryGoodPrice) " & _
-                     "VALUES('" & mdlGeneralSQLCE.SqlEscapeString(strNewDryGoodCode) & "','" & mdlGeneralSQLCE.SqlEscapeString(strNewDryGoodDescription) & "'," & sngDryGoodPrice & ")"
+                     "VALUES('" & mdlGeneralSQLCE.SqlEscapeString(strNewDryGoodCode) & "','" & mdlGeneralSQLCE.SqlEscapeString(strNewDryGoodDescription) & "'," & sngDryGoodPrice.ToString(System.Globalization.CultureInfo.InvariantCulture) & ")"
             ' The connection is opened only after the statement is built. A failure while
             ' building it still reaches Finally, where Close is called on the unopened
             ' connection.
             cnSQLCEConn.Open()
-            Dim cmdNewProduct As New SqlCeCommand(strSQL, cnSQLCEConn)
+            Using cmdNewProduct As New SqlCeCommand(strSQL, cnSQLCEConn)
             cmdNewProduct.ExecuteNonQuery()
+            End Using
         Catch SQLExp As SqlCeException
             If SQLExp.Message <> "" Then
                 MessageBox.Show(SQLExp.Message)
