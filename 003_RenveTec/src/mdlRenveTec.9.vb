@@ -194,10 +194,10 @@ Partial Module mdlRenveTec
             ' the UPDATE key.
             If Not String.IsNullOrEmpty(strAltBarcode) Then strProductCode = strAltBarcode
             decFixWeight = clsCEProducts.GetFixWeight(SQLCnn, strProductCode)
-            ' Branch order matters. A barcode with no weight adds one fixed weight even when
-            ' g_blnPrompt is on, so intEnteredQty only counts when the barcode carries a weight.
+            ' Branch order matters. With g_blnPrompt off, a barcode with no weight adds one fixed
+            ' weight; with it on, intEnteredQty fixed weights are added.
             ' Otherwise the barcode's own weight is added.
-            If clsGS1.GetWeight(strEAN128Barcode) = 0 And decFixWeight > 0 Then
+            If clsGS1.GetWeight(strEAN128Barcode) = 0 And decFixWeight > 0 And Not g_blnPrompt Then
                 dblWeight = GetCurrentTotalWeight(strProductCode) + CDbl(decFixWeight)
             ElseIf decFixWeight > 0 And g_blnPrompt Then
                 ' Fixed weight times the entered count, added to the stored total. For example,
