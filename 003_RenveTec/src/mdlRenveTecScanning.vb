@@ -257,8 +257,8 @@ Public Class ScannerCipherLab
         Protected Overrides Sub WndProc(ByRef strCapturedData As Microsoft.WindowsCE.Forms.Message)
             ' Declarations.
             Dim lngCode As Integer
-            ' The buffer holds 60 characters. Its contents after GetDecodeData are raised as
-            ' they stand, all 60 characters.
+            ' The buffer holds 60 characters. NUL characters are stripped from its contents
+            ' after GetDecodeData before they are raised.
             Dim strData As String = New String(Chr(0), 60)
 
             ' Process some custom messages only.
@@ -275,7 +275,7 @@ Public Class ScannerCipherLab
                     ' processing.
                     Case 7
                         lngCode = Reader.ReaderEngineAPI.GetDecodeData(strData, strData.Length)
-                        RaiseEvent OnDataCapture(strData)
+                        RaiseEvent OnDataCapture(strData.Replace(Chr(0), ""))
                 End Select
 
             End If
@@ -408,8 +408,11 @@ Public Class ScannerPointMobile
                 m_daScanner.aDecodeSetDecodeEnable(0)
                 'For FD-43 - Dockmate SMC, function aDecodeGetBarcodeData() will return data with invisible emty data
                 'Solution: remove 'Chr(0)' characters from the scanned data
-                OnScanData(data.Replace(Chr(0), ""))
-                m_daScanner.aDecodeSetDecodeEnable(1)
+                Try
+                    OnScanData(data.Replace(Chr(0), ""))
+                Finally
+                    m_daScanner.aDecodeSetDecodeEnable(1)
+                End Try
             End If
         Catch ex As Exception
 
