@@ -44,15 +44,14 @@ Partial Module mdlRenveTec
 
         intSQLSubmitStatments = intSQLSubmitStatments - 1
         If intSQLSubmitStatments = 0 Then
-          objIXRORIO.ExecuteSQLStatement(strSQL)
+          If Not objIXRORIO.ExecuteSQLStatement(strSQL) Then blnError = True
           DelaymSeconds(10)
           intSQLSubmitStatments = intSubmitSQLRecordCount
           strSQL = ""
         End If
       Next
-      objIXRORIO.ExecuteSQLStatement(strSQL)
+      If Not objIXRORIO.ExecuteSQLStatement(strSQL) And strSQL <> "" Then blnError = True
       DelaymSeconds(10)
-      blnError = False
       If blnError = False Then
         SQLCEDeleteTableRecords("ScannedRecords", strConnectionStringCE)
         SQLCEDeleteTableRecords("SubOperations", strConnectionStringCE)
@@ -91,6 +90,7 @@ Partial Module mdlRenveTec
           "fldGoodsReceivedWeight) " + _
           "VALUES (" + CStr(lngGoodsReceivedID) + ",'" + SqlEscapeString(GetProductCodeByEANBarcode(objTmpDataSet.Tables(0).Rows(intCounter).Item("fldProductEANBarcode"))) + "','" + SqlEscapeString(objTmpDataSet.Tables(0).Rows(intCounter).Item("fldProductType")) + "'," & objTmpDataSet.Tables(0).Rows(intCounter).Item("TotalQTY") & "," & objTmpDataSet.Tables(0).Rows(intCounter).Item("TotalWeight") & ")"
         blnTransactionStatus = objIXRORIO.ExecuteSQLStatement(strSQL)
+        If Not blnTransactionStatus Then blnError = True
         DelaymSeconds(10)
       Next
       If blnError = False Then
@@ -303,7 +303,7 @@ Partial Module mdlRenveTec
       Dim strSQL As String = "SELECT MAX(fldPalletID) AS MaxPallet FROM PALLET"
       Dim objTmpDataSet As DataSet = clsSQLServer.GetDataSetIXRORIO_SQL(strSQL)
       DelaymSeconds(10)
-      If objTmpDataSet.Tables(0).Rows.Count > 0 Then
+      If objTmpDataSet.Tables(0).Rows.Count > 0 AndAlso Not IsDBNull(objTmpDataSet.Tables(0).Rows(0).Item("MaxPallet")) Then
         GetLastPalletID = objTmpDataSet.Tables(0).Rows(0).Item("MaxPallet")
       End If
 
