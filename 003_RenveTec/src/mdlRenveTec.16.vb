@@ -39,8 +39,8 @@ Partial Module mdlRenveTec
     End Function
 
     ''' <summary>
-    ''' Product code of the first barcode on the local Pallet table, "PALLET-MIX" when the table is
-    ''' empty. Moved here from mdlIXRORIOWinCETerminal.14.vb.
+    ''' Product code of the one barcode on the local Pallet table, "PALLET-MIX" when it holds more
+    ''' than one and "" when it is empty. Moved here from mdlIXRORIOWinCETerminal.14.vb.
     ''' </summary>
     Function GetPalletProductCode() As String
         Dim strSQL As String
@@ -51,9 +51,9 @@ Partial Module mdlRenveTec
             strSQL = "SELECT fldProductEANBarcode FROM Pallet GROUP BY fldProductEANBarcode"
             dsPallet = SQLCEReturnDataSet(strSQL)
 
-            If dsPallet.Tables(0).Rows.Count > 0 Then
+            If dsPallet.Tables(0).Rows.Count = 1 Then
                 GetPalletProductCode = GetProductCodeByEANBarcode(CLng(dsPallet.Tables(0).Rows(0).Item(0)))
-            Else
+            ElseIf dsPallet.Tables(0).Rows.Count > 1 Then
                 GetPalletProductCode = "PALLET-MIX"
             End If
         Catch ex As Exception

@@ -146,7 +146,7 @@ Public Class LogonPalletCarcassJobTests
             Assert.Equal(pallet, CLng(details.Rows(1)(0)))
             Assert.Equal("New Pallet ID : " & pallet, f.lblMsg.Text)
             AssertPallet(pallet, 5, 24.85)
-            Assert.Equal("1002", TestSupport.ServerRows("IXRORIO", "SELECT fldProductCode FROM PALLET WHERE fldPalletID = @p0", pallet).Rows(0)(0))
+            Assert.Equal("PALLET-MIX", TestSupport.ServerRows("IXRORIO", "SELECT fldProductCode FROM PALLET WHERE fldPalletID = @p0", pallet).Rows(0)(0))
             Assert.Empty(LocalPalletSerials())
 
             ' The next carton goes onto that pallet: Set checks it on the server, and no new pallet is made.
