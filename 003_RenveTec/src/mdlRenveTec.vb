@@ -493,7 +493,7 @@ Partial Module mdlRenveTec
                 End If
             End If
 
-            UpdateOrder(lngSelectedOrderID, strEAN128Barcode, strSelectedProductType, intQty, Convert.ToSingle(clsGS1.GetWeight(strEAN128Barcode)), strNoteINFO)
+            UpdateOrder(lngOrderID, strEAN128Barcode, strSelectedProductType, intQty, Convert.ToSingle(clsGS1.GetWeight(strEAN128Barcode)), strNoteINFO)
             InsertScanRecord(strEAN128Barcode, 0, 1)
 
             ProcessOrder = True
