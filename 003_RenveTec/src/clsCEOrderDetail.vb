@@ -53,7 +53,7 @@ Public Class clsCEOrderDetail
         Using drResult As SqlCeDataReader = cmd.ExecuteReader
         ' When several lines match, the last row read wins.
         Do While drResult.Read
-            guidOrderDetailID = CType(CType(drResult.Item(0), System.Guid), System.Guid)
+            guidOrderDetailID = CType(drResult.Item(0), System.Guid)
         Loop
         drResult.Close()
         End Using
