@@ -253,17 +253,17 @@ Public Class frmReceivingByPO
     Private Sub RefreshDataGrid()
         Dim dsDataWindow As New DataSet
         Dim p_strSqlQuery As String
-        Dim ComPassWord As SqlCeCommand = Nothing
-        Dim DaPassword As SqlCeDataAdapter = Nothing
+        Dim cmdOrderDetail As SqlCeCommand = Nothing
+        Dim daOrderDetail As SqlCeDataAdapter = Nothing
         Try
             p_strSqlQuery = "SELECT OrderDetail.ProductCode, Products.ProductDescription, OrderDetail.OrderDetailsQTY, OrderDetail.OrderDetailsQTYReceived, OrderDetail.OrderDetailsQTYWeightReceived FROM OrderDetail INNER JOIN Products ON OrderDetail.ProductCode = Products.ProductCode WHERE (OrderDetail.OrderID = @OrderID) ORDER BY OrderDetail.ProductCode"
-            ComPassWord = New SqlCeCommand(p_strSqlQuery, m_SQLCEConnection)
-            With ComPassWord
+            cmdOrderDetail = New SqlCeCommand(p_strSqlQuery, m_SQLCEConnection)
+            With cmdOrderDetail
                 .Parameters.AddWithValue("@OrderID", g_guidPurchaseOrderID)
             End With
 
-            DaPassword = New SqlCeDataAdapter(ComPassWord)
-            DaPassword.Fill(dsDataWindow, "dsData")
+            daOrderDetail = New SqlCeDataAdapter(cmdOrderDetail)
+            daOrderDetail.Fill(dsDataWindow, "dsData")
             ' An empty result is still bound, which clears old rows, but the grid is disabled.
             If dsDataWindow.Tables("dsData").Rows.Count = 0 Then
                 dgStock.Enabled = False
@@ -277,8 +277,8 @@ Public Class frmReceivingByPO
         Catch ex As Exception
             If ex.Message <> "" Then MessageBox.Show(ex.Message)
         Finally
-            If Not DaPassword Is Nothing Then DaPassword.Dispose()
-            If Not ComPassWord Is Nothing Then ComPassWord.Dispose()
+            If Not daOrderDetail Is Nothing Then daOrderDetail.Dispose()
+            If Not cmdOrderDetail Is Nothing Then cmdOrderDetail.Dispose()
         End Try
 
     End Sub
