@@ -10,7 +10,7 @@ Partial Module mdlRenveTec
 
     ''' <summary>
     ''' True when the local tables Products, Operator and ProductType exist and Products and
-    ''' Operator hold rows. Moved here from mdlIXRORIOWinCETerminal.14.vb.
+    ''' Operator hold rows. Moved here from mdlIXRORIOWinCETerminal.DeviceHelpers.vb.
     ''' </summary>
     Function CheckLocalDataAvailable() As Boolean
         Dim dsTemp As DataSet
@@ -40,7 +40,7 @@ Partial Module mdlRenveTec
 
     ''' <summary>
     ''' Product code of the one barcode on the local Pallet table, "PALLET-MIX" when it holds more
-    ''' than one and "" when it is empty. Moved here from mdlIXRORIOWinCETerminal.14.vb.
+    ''' than one and "" when it is empty. Moved here from mdlIXRORIOWinCETerminal.DeviceHelpers.vb.
     ''' </summary>
     Function GetPalletProductCode() As String
         Dim strSQL As String
