@@ -65,14 +65,14 @@ Public Class frmMSALot
             txtHungStyle.Text = strLotDataPartsFromWebService(4)
             chkSaleYard.Checked = CBool(strLotDataPartsFromWebService(5))
 
-        Catch SqlCEException As System.Exception
+        Catch ex As System.Exception
             ' Error number 5 is reported as a lost connection.
             Select Case Err.Number
                 Case Is = 5
                     MessageBox.Show("Wireless Connection or Web Service Server Not Available." & Chr(13) & Chr(10) & "Check Wireless Indicator and Try Again.", "Communication Error")
 
                 Case Else
-                    MessageBox.Show("Error " & Err.Number & ": " & SqlCEException.Message)
+                    MessageBox.Show("Error " & Err.Number & ": " & ex.Message)
             End Select
         Finally
 
@@ -132,13 +132,13 @@ Public Class frmMSALot
             blnUpdated = myWebServices.SaveLotMSAData(lngLotID, CInt(strBreedPercentage), blnHGPStatus, blnRinseFlush, blnMilkFedVealer, strHungMethode, blnSaleYard)
             Return blnUpdated
 
-        Catch SqlCEException As System.Exception
+        Catch ex As System.Exception
             Select Case Err.Number
                 Case Is = 5
                     MessageBox.Show("Wireless Connection or Web Service Server Not Available." & Chr(13) & Chr(10) & "Check Wireless Indicator and Try Again.", "Communication Error")
 
                 Case Else
-                    MessageBox.Show("Error " & Err.Number & ": " & SqlCEException.Message)
+                    MessageBox.Show("Error " & Err.Number & ": " & ex.Message)
             End Select
         Finally
 
