@@ -170,49 +170,8 @@ Public Class clsCEProducts
     ''' <returns></returns>
     ''' <remarks></remarks>
     Friend Shared Function CheckBarcode(ByVal SQLCnn As SqlCeConnection, ByVal strEANCode As String) As String
-        Dim sqlStr As String
-        Dim sqlcommand As SqlCeCommand
-        Dim reader As SqlCeDataReader
-        Dim strResult As String = ""
-
-        sqlStr = "SELECT fldProductCode FROM ProductBarcodes WHERE fldProductAltBarcodes LIKE @fldProductAltBarcodes"
-        sqlcommand = New SqlCeCommand(sqlStr, SQLCnn)
-
-        With sqlcommand
-            .Parameters.AddWithValue("@fldProductAltBarcodes", strEANCode).Value = strEANCode
-        End With
-
-        reader = sqlcommand.ExecuteReader()
-
-        Do While reader.Read()
-            strResult = reader(0)
-        Loop
-
-        reader.Close()
-
-
-        If Not String.IsNullOrEmpty(strResult) Then
-
-            sqlStr = "SELECT ProductBarcode FROM Products WHERE ProductCode LIKE @ProductCode"
-            sqlcommand = New SqlCeCommand(sqlStr, SQLCnn)
-
-            With sqlcommand
-                .Parameters.AddWithValue("@ProductCode", strResult).Value = strResult
-            End With
-
-
-            reader = sqlcommand.ExecuteReader()
-
-            strResult = ""
-
-            Do While reader.Read()
-                strResult = reader(0)
-            Loop
-
-            reader.Close()
-
-        End If
-        Return strResult
+        ' The same two-step lookup as CheckAltBarcode on the caller's connection.
+        Return CheckAltBarcode(SQLCnn, strEANCode)
     End Function
     ''' <summary>
     ''' Same two-step lookup as the other CheckAltBarcode, but it runs on the caller's open
