@@ -101,9 +101,9 @@ Public Class clsGS1
         Dim strField2 As String = ""
         Dim strFormatter As String = ""
 
-        ' Group separators are stripped before parsing, so every field except the serial is cut by
-        ' the fixed length taken here, never by a separator.
-        strBarcode = Replace(strBarcode, Chr(29), "")
+        ' A group separator ends a batch or a serial. One left in front by the previous element is
+        ' dropped here; the others stay until their field is cut at them.
+        If Microsoft.VisualBasic.Left(strBarcode, 1) = Chr(29) Then strBarcode = Mid(strBarcode, 2)
         strField1 = Mid(strBarcode, 1, 2)
         Select Case strField1
             Case "00"
@@ -122,6 +122,7 @@ Public Class clsGS1
             Case "10"
                 intGS1Identifier = GS1Identifier.BATCH_LOT
                 strValue = Mid(strBarcode, 3, 8)
+                If InStr(strValue, Chr(29)) > 0 Then strValue = Microsoft.VisualBasic.Left(strValue, InStr(strValue, Chr(29)) - 1)
                 strBarcode = Replace(strBarcode, strField1 & strValue, "")
                 strBarcodePart = strValue
             Case "11"
@@ -152,9 +153,10 @@ Public Class clsGS1
                 strBarcodePart = Mid(strBarcodePart, 5, 2) & "/" & Mid(strBarcodePart, 3, 2) & "/" & Mid(strBarcodePart, 1, 2)
             Case "21"
                 intGS1Identifier = GS1Identifier.SERIAL
-                ' Takes everything after the prefix, so the serial consumes the rest of the
-                ' barcode and parsing ends after it.
+                ' Takes everything after the prefix up to a group separator, so without one the
+                ' serial consumes the rest of the barcode and parsing ends after it.
                 strBarcodePart = Mid(strBarcode, 3)
+                If InStr(strBarcodePart, Chr(29)) > 0 Then strBarcodePart = Microsoft.VisualBasic.Left(strBarcodePart, InStr(strBarcodePart, Chr(29)) - 1)
                 strBarcode = Replace(strBarcode, strField1 & strBarcodePart, "")
             Case "30"
                 intGS1Identifier = GS1Identifier.QTY
@@ -186,7 +188,7 @@ Public Class clsGS1
                 intGS1Identifier = GS1Identifier.PRICE
                 strBarcodePart = Mid(strBarcode, 3, 8)
                 strBarcode = Replace(strBarcode, strField1 & strBarcodePart, "")
-                strBarcodePart = Mid(strBarcode, 5, 4) & "." & Mid(strBarcode, 9, 2)
+                strBarcodePart = Mid(strBarcodePart, 3, 4) & "." & Mid(strBarcodePart, 7, 2)
         End Select
         Return strBarcodePart
 
@@ -242,7 +244,6 @@ Public Class clsGS1
         End Select
 
         strDate = GetDate(strBarcodeScanned, strDatePrefix)
-        strScale = Mid(strBarcodeScanned, 16, 1)
 
         ' blnIsVariableWeight is set only for input longer than 13 characters, so shorter input
         ' always gets indicator "1".
@@ -251,10 +252,17 @@ Public Class clsGS1
         Else
             strGTinCode = "1" & strGTinCode
         End If
-        ' Rebuilds the 16-character code element, then weight and date. The part from position 35
-        ' onward is copied unchanged, and it lines up only when the scan had a 16-character code,
-        ' a 10-character weight and an 8-character date.
-        strFinalGS1128Barcode = strGTinCode & strScale & strWeightPrefix & strDatePrefix & strDate & Mid(strBarcodeScanned, 35)
+        ' The check digit is worked out for the new indicator: from the left, odd digits weigh 3.
+        Dim intSum As Integer = 0
+        For intDigit As Integer = 1 To 13
+            intSum += CInt(Mid(strGTinCode, intDigit, 1)) * IIf(intDigit Mod 2 = 1, 3, 1)
+        Next
+        strScale = CStr((10 - intSum Mod 10) Mod 10)
+        ' Rebuilds the 16-character code element, then weight and date. What follows the scan's
+        ' code, weight and date elements is copied unchanged.
+        Dim intRest As Integer = 17 + IIf(Mid(strBarcodeScanned, 17, 3) = "310", 10, 0) + Len(strDatePrefix & strDate)
+        If Mid(strBarcodeScanned, intRest, 3) = "310" Then intRest += 10
+        strFinalGS1128Barcode = strGTinCode & strScale & strWeightPrefix & strDatePrefix & strDate & Mid(strBarcodeScanned, intRest)
 
         strFinalGS1128Barcode = "01" & strFinalGS1128Barcode
         Return strFinalGS1128Barcode
@@ -302,9 +310,11 @@ Public Class clsGS1
         Select Case Microsoft.VisualBasic.Left(strDummy, 3)
             Case "310" ' NEW 3101 format
                 Dim pow As String = Microsoft.VisualBasic.Mid(strDummy, 4, 1)
-                ' A power of 0 or above 5 falls through. The next Select then sees "31", which is
-                ' not a date prefix, and returns 0.
+                ' A power above 5 falls through. The next Select then sees "31", which is not a
+                ' date prefix, and returns 0.
                 Select Case pow
+                    Case 0
+                        Return CDec(Microsoft.VisualBasic.Mid(strDummy, 5, 6))
                     Case 1
                         ' The fourth character n sets the divisor to 10^n. For example
                         ' "3102001250" gives 1250 / 100 = 12.5.
@@ -329,6 +339,8 @@ Public Class clsGS1
                     Case "310" ' NEW 3101 format
                         Dim pow As String = Microsoft.VisualBasic.Mid(strDummy, 4, 1)
                         Select Case pow
+                            Case 0
+                                Return CDec(Microsoft.VisualBasic.Mid(strDummy, 5, 6))
                             Case 1
                                 Return CDec(Microsoft.VisualBasic.Mid(strDummy, 5, 6)) / 10
                             Case 2
@@ -348,6 +360,8 @@ Public Class clsGS1
                     Case "310" ' NEW 3101 format
                         Dim pow As String = Microsoft.VisualBasic.Mid(strDummy, 4, 1)
                         Select Case pow
+                            Case 0
+                                Return CDec(Microsoft.VisualBasic.Mid(strDummy, 5, 6))
                             Case 1
                                 Return CDec(Microsoft.VisualBasic.Mid(strDummy, 5, 6)) / 10
                             Case 2
@@ -368,6 +382,8 @@ Public Class clsGS1
                     Case "310" ' NEW 3101 format
                         Dim pow As String = Microsoft.VisualBasic.Mid(strDummy, 4, 1)
                         Select Case pow
+                            Case 0
+                                Return CDec(Microsoft.VisualBasic.Mid(strDummy, 5, 6))
                             Case 1
                                 Return CDec(Microsoft.VisualBasic.Mid(strDummy, 5, 6)) / 10
                             Case 2
@@ -388,6 +404,8 @@ Public Class clsGS1
                     Case "310" ' NEW 3101 format
                         Dim pow As String = Microsoft.VisualBasic.Mid(strDummy, 4, 1)
                         Select Case pow
+                            Case 0
+                                Return CDec(Microsoft.VisualBasic.Mid(strDummy, 5, 6))
                             Case 1
                                 Return CDec(Microsoft.VisualBasic.Mid(strDummy, 5, 6)) / 10
                             Case 2
@@ -483,6 +501,8 @@ Public Class clsGS1
             Case "310" ' NEW 3101 format
                 Dim pow As String = Microsoft.VisualBasic.Mid(strDummy, 4, 1)
                 Select Case pow
+                    Case 0
+                        Return CDec(Microsoft.VisualBasic.Mid(strDummy, 5, 6))
                     Case 1
                         Return CDec(Microsoft.VisualBasic.Mid(strDummy, 5, 6)) / 10
                     Case 2
@@ -503,6 +523,8 @@ Public Class clsGS1
                     Case "310" ' NEW 3101 format
                         Dim pow As String = Microsoft.VisualBasic.Mid(strDummy, 4, 1)
                         Select Case pow
+                            Case 0
+                                Return CDec(Microsoft.VisualBasic.Mid(strDummy, 5, 6))
                             Case 1
                                 Return CDec(Microsoft.VisualBasic.Mid(strDummy, 5, 6)) / 10
                             Case 2
@@ -522,6 +544,8 @@ Public Class clsGS1
                     Case "310" ' NEW 3101 format
                         Dim pow As String = Microsoft.VisualBasic.Mid(strDummy, 4, 1)
                         Select Case pow
+                            Case 0
+                                Return CDec(Microsoft.VisualBasic.Mid(strDummy, 5, 6))
                             Case 1
                                 Return CDec(Microsoft.VisualBasic.Mid(strDummy, 5, 6)) / 10
                             Case 2
@@ -542,6 +566,8 @@ Public Class clsGS1
                     Case "310" ' NEW 3101 format
                         Dim pow As String = Microsoft.VisualBasic.Mid(strDummy, 4, 1)
                         Select Case pow
+                            Case 0
+                                Return CDec(Microsoft.VisualBasic.Mid(strDummy, 5, 6))
                             Case 1
                                 Return CDec(Microsoft.VisualBasic.Mid(strDummy, 5, 6)) / 10
                             Case 2
@@ -562,6 +588,8 @@ Public Class clsGS1
                     Case "310" ' NEW 3101 format
                         Dim pow As String = Microsoft.VisualBasic.Mid(strDummy, 4, 1)
                         Select Case pow
+                            Case 0
+                                Return CDec(Microsoft.VisualBasic.Mid(strDummy, 5, 6))
                             Case 1
                                 Return CDec(Microsoft.VisualBasic.Mid(strDummy, 5, 6)) / 10
                             Case 2

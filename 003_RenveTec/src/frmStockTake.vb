@@ -760,6 +760,7 @@ Public Class frmStockTake
                                         InsertScanRecord(strNewBarcode, cmbLocations.SelectedValue, 1)
                                         intQTY -= 1
                                     Loop
+                                    ProcessData(strCode, 1)
                                 Else
                                     If chkPromptQTY.Checked = True Then
                                         Dim frmKeyboardNumeric As New frmKeyboardNumeric
@@ -787,10 +788,9 @@ Public Class frmStockTake
                                         End If
                                     Else
                                         InsertScanRecord(strCode, cmbLocations.SelectedValue, 1)
+                                        ProcessData(strCode, 1)
                                     End If
                                 End If
-
-                                ProcessData(strCode, 1)
                             Else
                                 lblMsg.Text = "Not a valid EAN Barcode!"
                                 MsgBox("Not a valid EAN Barcode!", MsgBoxStyle.Exclamation, "Barcode Error")
@@ -1198,8 +1198,8 @@ Public Class frmStockTake
                         End If
 
                     ' For thirteen digits, only a 02 prefix is treated as price-embedded, and the
-                    ' format setting decides which fields are read. Any other prefix keeps the
-                    ' first twelve digits and drops the check digit, e.g. 0012345678905 gives
+                    ' format setting decides which fields are read. Any other prefix or format keeps
+                    ' the first twelve digits and drops the check digit, e.g. 0012345678905 gives
                     ' 1234567890.
                     Case 13
                         Select Case strPriceEmbeddedBarcodeFormat
@@ -1243,7 +1243,8 @@ Public Class frmStockTake
                                     txtProductWeight.Text = "0"
                                 End If
                             Case Else
-
+                                txtProductCode.Text = CLng(Mid(strCode, 1, 12))
+                                txtProductWeight.Text = "0"
                         End Select
                         ' The description is read for whatever code the branch left in the box. An
                         ' empty result ends the scan here, and Finally still runs.
@@ -1590,6 +1591,7 @@ Public Class frmStockTake
                                         InsertScanRecord(strNewBarcode, cmbLocations.SelectedValue, 1)
                                         intQTY -= 1
                                     Loop
+                                    ProcessData(strCode, 1)
                                 Else
                                     ' Without AI 30, the GTIN section decides whether the product
                                     ' exists. Unknown products end the scan before any prompt.
@@ -1627,10 +1629,9 @@ Public Class frmStockTake
                                         End If
                                     Else
                                         InsertScanRecord(strCode, cmbLocations.SelectedValue, 1)
+                                        ProcessData(strCode, 1)
                                     End If
                                 End If
-
-                                ProcessData(strCode, 1)
                             Else
                                 lblMsg.Text = "Not a valid EAN Barcode!"
                                 MsgBox("Not a valid EAN Barcode!", MsgBoxStyle.Exclamation, "Barcode Error")

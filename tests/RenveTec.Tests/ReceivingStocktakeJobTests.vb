@@ -116,7 +116,8 @@ Public Class ReceivingStocktakeJobTests
     End Sub
 
     ''' <summary>
-    ''' Start, scans (one counted through the keypad with Prompt ticked, one unknown), a pallet label
+    ''' Start, scans (one counted through the keypad with Prompt ticked, a label so counted once and
+    ''' one not at all when the keypad is closed, one unknown), a pallet label
     ''' that brings in the pallet's items, End, Upload: the scans reach the server's StockTake.
     ''' </summary>
     <Fact>
@@ -136,6 +137,10 @@ Public Class ReceivingStocktakeJobTests
                                                     kb.btn2.PerformClick()
                                                     kb.btn5.PerformClick()
                                                     kb.btnOK.PerformClick()
+                                                End Sub, Action(Of Form)),
+                                          CType(Sub(k As Form)
+                                                    CType(k, frmKeyboardNumeric).btn3.PerformClick()
+                                                    CType(k, frmKeyboardNumeric).btnOK.PerformClick()
                                                 End Sub, Action(Of Form)))
                 StandInScanInput.Submit("9312345000104")
                 StandInScanInput.Submit("9312345000104")
@@ -143,17 +148,21 @@ Public Class ReceivingStocktakeJobTests
                 f.chkPromptQTY.Checked = True
                 StandInScanInput.Submit("9312345000272")
                 Assert.True(TestSupport.PumpUntil(Function() d.Texts.Count = 1))
+                StandInScanInput.Submit("0199312345000340" & "3102001250" & "13240603" & "21123456")   ' 42 characters, no AI 30: 3 typed
+                Assert.True(TestSupport.PumpUntil(Function() d.Texts.Count = 2))
+                StandInScanInput.Submit("0199312345000580" & "3102001250" & "13240603" & "21123457")   ' the keypad is closed
+                Assert.True(TestSupport.PumpUntil(Function() d.Texts.Count = 3))
                 f.chkPromptQTY.Checked = False
                 StandInScanInput.Submit(UnknownEan)
-                Assert.True(TestSupport.PumpUntil(Function() d.Texts.Count = 2))
-                Assert.Contains("does not exists", d.Texts(1))
+                Assert.True(TestSupport.PumpUntil(Function() d.Texts.Count = 4))
+                Assert.Contains("does not exists", d.Texts(3))
                 StandInScanInput.Submit("00093123450000000013")
                 Assert.True(TestSupport.PumpUntil(Function() f.lblMsg.Text = "Processing Pallet 1..."))
                 TestSupport.Pump(300)
             End Using
             ' Pallet 1 holds two more Beef Rump (1001), of 12.40 and 11.80 kg.
             Dim counted As DataTable = TestSupport.LocalRows("SELECT ProductCode, Quantity FROM Products WHERE Quantity > 0 ORDER BY ProductCode")
-            Assert.Equal({"1001:4", "1002:25"}, counted.Rows.Cast(Of DataRow)().Select(Function(r) r(0).ToString() & ":" & CInt(r(1))).ToArray())
+            Assert.Equal({"1001:4", "1002:25", "1003:3"}, counted.Rows.Cast(Of DataRow)().Select(Function(r) r(0).ToString() & ":" & CInt(r(1))).ToArray())
             TestSupport.Click(f.btnEnd)
             Using d As New DialogAnswerer(DialogResult.OK)
                 TestSupport.Click(f.btnUpload)
@@ -161,11 +170,11 @@ Public Class ReceivingStocktakeJobTests
             End Using
 
             Dim rows As DataTable = TestSupport.ServerRows("IXRORIO", "SELECT fldStockTakeProductBarCode, fldStockTakeProductQty, fldStockTakeLocationID FROM STOCKTAKE WHERE fldStockTakeID > @p0 ORDER BY fldStockTakeID", lastId)
-            Assert.Equal(4, rows.Rows.Count)
+            Assert.Equal(5, rows.Rows.Count)
             Assert.All(rows.Rows.Cast(Of DataRow)(), Sub(r) Assert.Equal(1, CInt(r(2))))
-            Assert.Equal(28, rows.Rows.Cast(Of DataRow)().Sum(Function(r) CInt(r(1))))
+            Assert.Equal(31, rows.Rows.Cast(Of DataRow)().Sum(Function(r) CInt(r(1))))
             Assert.Equal("931234500027", rows.Rows(2)(0))
-            Assert.Equal("00093123450000000013", rows.Rows(3)(0))
+            Assert.Equal("00093123450000000013", rows.Rows(4)(0))
             Assert.Empty(TestSupport.LocalRows("SELECT * FROM ScannedRecords").Rows)
         Finally
             TestSupport.CloseForm(f)
