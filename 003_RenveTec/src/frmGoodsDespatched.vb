@@ -552,7 +552,7 @@ Public Class frmGoodsDespatched
                                 Dim strProductCode1 As String
                                 strProductCode1 = GetProductCodeByEANBarcode(CLng(dgStock(dgStock.CurrentCell.RowNumber, 6)))
                                 'Convert Unbranded ConeNote to EAN128 Branded Format and Continue Scanning.
-                                strBarcodeEAN128 = MergeToEANBarcodeFromProductCode(txtProductCode.Text, clsGS1.GetWeight(strBarcodeEAN128))
+                                strBarcodeEAN128 = MergeToEANBarcodeFromProductCode(strProductCode1, clsGS1.GetWeight(strBarcodeEAN128))
 
                             End If
 
@@ -571,7 +571,7 @@ Public Class frmGoodsDespatched
             End If
 
         Catch ex As Exception
-
+            If ex.Message <> "" Then MessageBox.Show(ex.Message)
         End Try
         Exit Sub
 NoPriceRetail:

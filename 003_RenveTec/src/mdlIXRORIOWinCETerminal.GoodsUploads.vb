@@ -361,19 +361,20 @@ Partial Module mdlIXRORIOWinCETerminal
                     End If
 
                     If Not IsDBNull(objRSGoodsDespatched.Tables(0).Rows(intCompID).Item("fldProductReplaceEANBarcode")) Then
+                        Dim lngSMSProductID As Long = GetSMSProductIDWS(objRSGoodsDespatched.Tables(0).Rows(intCompID).Item("fldProductEANBarcode"))
+                        If lngSMSProductID > 0 Then
+                            strWsSQL = "UPDATE OrdersDetails SET ProductID = " & _
+                            FormatSQLNumber(lngSMSProductID) & ", " & _
+                            "OrderItemNote = '" & _
+                            Replace(objRSGoodsDespatched.Tables(0).Rows(intCompID).Item("fldOrderItemNote").ToString, "'", "''") & " replaced from " & _
+                            Replace(objRSGoodsDespatched.Tables(0).Rows(intCompID).Item("fldProductReplaceEANBarcode").ToString, "'", "''") & "'," & _
+                            "ItemQuantity = " & FormatSQLNumber(objRSGoodsDespatched.Tables(0).Rows(intCompID).Item("fldQty")) & " " & _
+                            "WHERE (OrderID = " & lngSelectedOrderID & " AND ProductID = " & _
+                            FormatSQLNumber(objRSGoodsDespatched.Tables(0).Rows(intCompID).Item("fldProductSMSID")) & ")"
 
-                        strWsSQL = "UPDATE OrdersDetails SET ProductID = " & _
-                        FormatSQLNumber(GetSMSProductIDWS(objRSGoodsDespatched.Tables(0).Rows(intCompID).Item("fldProductEANBarcode"))) & ", " & _
-                        "OrderItemNote = '" & _
-                        Replace(objRSGoodsDespatched.Tables(0).Rows(intCompID).Item("fldOrderItemNote").ToString, "'", "''") & " replaced from " & _
-                        Replace(objRSGoodsDespatched.Tables(0).Rows(intCompID).Item("fldProductReplaceEANBarcode").ToString, "'", "''") & "'," & _
-                        "ItemQuantity = " & FormatSQLNumber(objRSGoodsDespatched.Tables(0).Rows(intCompID).Item("fldQty")) & " " & _
-                        "WHERE (OrderID = " & lngSelectedOrderID & " AND ProductID = " & _
-                        FormatSQLNumber(objRSGoodsDespatched.Tables(0).Rows(intCompID).Item("fldProductSMSID")) & ")"
-
-                        blnresulting = IXRORIOWebService.ExecuteSQLStatementSMS(strWsSQL)
-                        DelaymSeconds(10)
-
+                            blnresulting = IXRORIOWebService.ExecuteSQLStatementSMS(strWsSQL)
+                            DelaymSeconds(10)
+                        End If
                     End If
 
                     If InStr(UCase(objRSGoodsDespatched.Tables(0).Rows(intCompID).Item("fldOrderItemNote").ToString), UCase("Product UnAvailable")) > 0 Then

@@ -165,7 +165,7 @@ Partial Module mdlRenveTec
 
 
   Public Sub UploadGoodsDespatchedWS()
-    Dim objTmpDataSet As DataSet, intCounter As Integer, lngGoodsDespatchID As Long
+    Dim objTmpDataSet As DataSet, intCounter As Integer, lngGoodsDespatchID As Long, lngSMSProductID As Long
     Dim objIXRORIO As IXRORIO.IXRORIOWebServices
     Dim blnTransactionStatus As Boolean
     Dim strSQL As String
@@ -222,18 +222,21 @@ Partial Module mdlRenveTec
               End If
             End If
           End If
-          blnTransactionStatus = objIXRORIO.ExecuteSQLStatementSMS(strSQL)
+          If strSQL <> "" Then blnTransactionStatus = objIXRORIO.ExecuteSQLStatementSMS(strSQL)
           DelaymSeconds(10)
           If Not IsDBNull(objTmpDataSet.Tables(0).Rows(intCounter).Item("fldProductReplaceEANBarcode")) Then
-            strSQL = "UPDATE OrdersDetails SET ProductID = " + CStr(GetSMSProductIDWS(CLng(objTmpDataSet.Tables(0).Rows(intCounter).Item("fldProductEANBarcode")))) + ", " + _
-            "OrderItemNote = '" + _
-            SqlEscapeString("'" & objTmpDataSet.Tables(0).Rows(intCounter).Item("fldOrderItemNote") & "' replaced from " & objTmpDataSet.Tables(0).Rows(intCounter).Item("fldProductReplaceEANBarcode")) + _
-            "'," + _
-            "ItemQuantity = " & objTmpDataSet.Tables(0).Rows(intCounter).Item("fldQty") & " " & _
-            "WHERE (OrderID = " & lngSelectedOrderID & _
-            " AND ProductID = " & objTmpDataSet.Tables(0).Rows(intCounter).Item("fldProductSMSID") & ")"
-            blnTransactionStatus = objIXRORIO.ExecuteSQLStatementSMS(strSQL)
-            DelaymSeconds(10)
+            lngSMSProductID = GetSMSProductIDWS(CLng(objTmpDataSet.Tables(0).Rows(intCounter).Item("fldProductEANBarcode")))
+            If lngSMSProductID > 0 Then
+              strSQL = "UPDATE OrdersDetails SET ProductID = " + CStr(lngSMSProductID) + ", " + _
+              "OrderItemNote = '" + _
+              SqlEscapeString("'" & objTmpDataSet.Tables(0).Rows(intCounter).Item("fldOrderItemNote") & "' replaced from " & objTmpDataSet.Tables(0).Rows(intCounter).Item("fldProductReplaceEANBarcode")) + _
+              "'," + _
+              "ItemQuantity = " & objTmpDataSet.Tables(0).Rows(intCounter).Item("fldQty") & " " & _
+              "WHERE (OrderID = " & lngSelectedOrderID & _
+              " AND ProductID = " & objTmpDataSet.Tables(0).Rows(intCounter).Item("fldProductSMSID") & ")"
+              blnTransactionStatus = objIXRORIO.ExecuteSQLStatementSMS(strSQL)
+              DelaymSeconds(10)
+            End If
           End If
           If InStr(UCase(CStr(objTmpDataSet.Tables(0).Rows(intCounter).Item("fldOrderItemNote"))), UCase("Product UnAvailable")) > 0 Then
             strSQL = "UPDATE OrdersDetails SET ProductPick = 1 WHERE (OrderID = " + CStr(lngSelectedOrderID) + _

@@ -174,7 +174,7 @@ Public Class OrderDespatchJobTests
                 Next
                 Assert.True(TestSupport.PumpUntil(Function() LocalDespatchLines().Contains("931234500034 1 1")), String.Join(", ", LocalDespatchLines()))
                 TestSupport.Pump(1100)   ' entered lines get serials from the clock (HHmmss): not two in one second
-                TapRow(f.dgStock, 931234500034L)
+                TapRow(f.dgStock, 931234500034L, False)     ' moved to by keys: the code box keeps "Product Code"
                 f.chkWeightOnly.Checked = True
                 StandInScanInput.Submit(Label("931234500027", 105, 99999))   ' a serial no HHmmss-made carton serial holds
                 Assert.True(TestSupport.PumpUntil(Function() LocalDespatchLines().Contains("931234500034 2 2.05")), String.Join(", ", LocalDespatchLines()) & " | " & d.ToString())
@@ -284,11 +284,11 @@ Public Class OrderDespatchJobTests
         TestSupport.Click(enterButton)
     End Sub
 
-    ''' <summary>Taps the grid line of a product barcode (column 6), as the user does before Replace, N/A or Weight Only.</summary>
-    Private Shared Sub TapRow(grid As DataGrid, barcode As Long)
+    ''' <summary>Taps the grid line of a product barcode (column 6), as the user does before Replace, N/A or Weight Only, or only moves to it.</summary>
+    Private Shared Sub TapRow(grid As DataGrid, barcode As Long, Optional tap As Boolean = True)
         Dim rows = CType(grid.DataSource, DataTable)
         grid.CurrentCell = New DataGridCell(Enumerable.Range(0, rows.Rows.Count).First(Function(i) CLng(grid(i, 6)) = barcode), 0)
-        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grid, {EventArgs.Empty})
+        If tap Then GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grid, {EventArgs.Empty})
         TestSupport.Pump()
     End Sub
 
