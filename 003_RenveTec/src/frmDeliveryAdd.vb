@@ -289,7 +289,8 @@ Public Class frmDeliveryAdd
     Private Sub ClearForm()
         Try
 
-            ' Clear blanks txtID but keeps lngDeliveryID, so later adds still use the last ID.
+            ' Clear blanks txtID and takes the next delivery ID, so later adds start a new delivery.
+            lngDeliveryID = GetNextDeliveryID()
             dtpDate.Text = Format(Date.Now, "dd/MM/yyyy")
             txtID.Text = ""
             txtNote.Text = ""

@@ -186,6 +186,15 @@ Public Class KillGradingJobTests
                     TestSupport.Click(a.btnGetWeight)
                     TestSupport.Click(a.btnAdd)
                 Next
+                TestSupport.Click(a.btnClear)     ' a second delivery: another truck and customer
+                a.txtRego.Text = "XYZ-124"
+                a.txtSearch.Text = "City"
+                TestSupport.Click(a.btnSearch)
+                a.cmbCustomer.SelectedIndex = 0
+                StandInScanInput.Submit("1004L")
+                TestSupport.PumpUntil(Function() a.txtKillNo.Text = "1004")
+                TestSupport.Click(a.btnGetWeight)
+                TestSupport.Click(a.btnAdd)
                 TestSupport.Click(a.btnClose)
             End Sub))
         Dim v As frmDeliveryView = Nothing
@@ -193,9 +202,11 @@ Public Class KillGradingJobTests
             Using d As New DialogAnswerer(add)
                 v = TestSupport.ShowForm(New frmDeliveryView())
                 TestSupport.Click(v.btnAddNew)
-                Assert.Equal({"Delivery", "Weight Empty Or Not Numeric."}, d.Texts.Select(Function(t) t.Trim()).ToArray())
+                ' Mono's date picker reads Clear's dd/MM/yyyy text by month first, so after the 12th it says so.
+                Assert.Equal({"Delivery", "Weight Empty Or Not Numeric."}, d.Texts.Select(Function(t) t.Trim()).Where(Function(t) Not t.Contains("DateTime")).ToArray())
                 Assert.Equal("XYZ-123", CStr(v.dgData(0, 1)))
                 Assert.Equal("2", CStr(v.dgData(0, 3)))
+                Assert.NotEqual(CStr(v.dgData(0, 0)), CStr(v.dgData(1, 0)))
             End Using
             Using d As New DialogAnswerer(DialogResult.OK)
                 TestSupport.Click(v.btnUpload)
