@@ -35,7 +35,7 @@ Public Class clsSQLStocktake
         ByVal lngfldStockTakeSerial As Nullable(Of Int64), _
         ByVal lngfldStockTakeLocationID As Nullable(Of Int64)) As Int64
 
-        Dim objConnectionString As Object
+        Dim objConnectionString As Object = strConnectionStringSQL_IXRORIO
 
         ' The generated-key insert leaves out fldStockTakeID so the database assigns it. The
         ' columns and the VALUES list pair by position. Parameters bind by name, so the Add calls
@@ -207,7 +207,7 @@ Public Class clsSQLStocktake
         ByVal lngfldStockTakeSerial As Nullable(Of Int64), _
         ByVal lngfldStockTakeLocationID As Nullable(Of Int64))
 
-        Dim objConnectionString As Object
+        Dim objConnectionString As Object = strConnectionStringSQL_IXRORIO
 
         ' The caller supplies the key: fldStockTakeID is written from lngfldStockTakeID and
         ' nothing is read back. A key that already exists fails the insert, and the caller sees
@@ -337,7 +337,7 @@ Public Class clsSQLStocktake
     ''' <remarks>Throws ApplicationException.</remarks>
     ''' --- End of Comments ---------------------------------------------------------
     Friend Shared Sub InsertAutoKeys(ByVal drRow As DataRow)
-        Dim objConnectionString As Object
+        Dim objConnectionString As Object = strConnectionStringSQL_IXRORIO
 
         ' In the DataRow variant, values are read by column name. drRow must contain every column
         ' named below, or the indexer throws and the call fails with ApplicationException.
@@ -442,7 +442,7 @@ Public Class clsSQLStocktake
     ''' <remarks>Throws ApplicationException.</remarks>
     ''' --- End of Comments ---------------------------------------------------------
     Friend Shared Sub InsertManualKeys(ByVal drRow As DataRow)
-        Dim objConnectionString As Object
+        Dim objConnectionString As Object = strConnectionStringSQL_IXRORIO
 
         ' The key is taken from drRow("fldStockTakeID") along with every other column. The row is
         ' only read, never written, so it already holds its key.
