@@ -494,7 +494,7 @@ Public Class frmMSAGrading
             blnError = False
 
             'Init provider string for SQL server
-            strProvider = "Provider=sqloledb; Data Source=" & strSQLSRV & ";Initial Catalog=" & strSQLDB_IXRORIO & " ; User Id=sa;Password=" & strSQLSAPWD
+            strProvider = "Provider=sqloledb; Data Source=" & strSQLSRV & ";Initial Catalog=" & strSQLDB_IXRORIO & " ; User Id=" & strSQLUser & ";Password=" & strSQLSAPWD
 
             objRDA = Nothing
 

@@ -538,7 +538,7 @@ Public Class frmMSAGradingOffLine
 
             Dim strRemoteConnectionString As String = "Provider=sqloledb; Data Source=" & strSQLSRV & _
                                         ";Initial Catalog=" & strSQLDB_IXRORIO & _
-                                        " ; User Id=sa;Password=" & strSQLSAPWD
+                                        " ; User Id=" & strSQLUser & ";Password=" & strSQLSAPWD
 
             Dim RemoteDBCmd As SqlCeRemoteDataAccess = Nothing
             Dim sSQL As String

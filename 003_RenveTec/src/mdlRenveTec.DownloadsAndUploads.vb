@@ -113,7 +113,7 @@ Partial Module mdlRenveTec
                 ", fldMSASaleyard = " & CStr(IIf(blnSaleYard = False, 0, 1)) &
                 " WHERE (fldLotID = " & lngLotID.ToString & ")"
 
-                strSQLConnection = "Provider=sqloledb; Data Source=" & strSQLSRV & ";Initial Catalog=" & strSQLDB_IXRORIO & " ; User Id=sa;Password=" & strSQLSAPWD
+                strSQLConnection = "Provider=sqloledb; Data Source=" & strSQLSRV & ";Initial Catalog=" & strSQLDB_IXRORIO & " ; User Id=" & strSQLUser & ";Password=" & strSQLSAPWD
                 rda = Nothing
                 rda = New SqlCeRemoteDataAccess
                 rda.InternetUrl = strSQLCEAgentURL

@@ -160,9 +160,9 @@ Partial Module mdlRenveTec
 
     Sub Main()
         GetConfigurationData()
-        ' Built after GetConfigurationData so the loaded password, database and server are used,
+        ' Built after GetConfigurationData so the loaded user, password, database and server are used,
         ' not the defaults.
-        strConnectionString = "Persist Security Info=True;User ID=sa;Password=" & strSQLSAPWD & ";Initial Catalog=" & strSQLDB_IXRORIO & ";Data Source=" & strSQLSRV
+        strConnectionString = "Persist Security Info=True;User ID=" & strSQLUser & ";Password=" & strSQLSAPWD & ";Initial Catalog=" & strSQLDB_IXRORIO & ";Data Source=" & strSQLSRV
         Application.Run(New frmMainMenu)
     End Sub
 
