@@ -585,8 +585,6 @@ Public Class clsCEProducts
                 blnCheck = True
             End While
             readerFV.Close()
-            ' GetEANCode matches by prefix, so product code "123" can also resolve to the barcode
-            ' of "1234".
             If blnCheck Then strEANBarcodeCheck = clsCEProducts.GetEANCode(cnn, strProductCode)
         End If
 
@@ -596,8 +594,7 @@ Public Class clsCEProducts
     End Function
 
     ''' <summary>
-    ''' Prefix match on ProductCode: "12" matches "12", "120" and "12A", and the last row read wins.
-    ''' An empty code matches every product.
+    ''' LIKE with no added wildcard, as in CheckAltBarcode, so "12" matches product "12" only.
     ''' </summary>
     Friend Shared Function GetEANCode(ByVal cnn As SqlCeConnection, ByVal strPLUCode As String) As String
         Dim cmd As SqlCeCommand
@@ -608,7 +605,7 @@ Public Class clsCEProducts
         cmd = New SqlCeCommand(strSQL, cnn)
 
         With cmd
-            .Parameters.AddWithValue("@ProductCode", strPLUCode + "%").Value = strPLUCode + "%"
+            .Parameters.AddWithValue("@ProductCode", strPLUCode).Value = strPLUCode
         End With
         reader = cmd.ExecuteReader()
         While reader.Read
