@@ -222,7 +222,8 @@ Public Class frmDryGoods
 
     Private Sub btnEnter_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEnter.Click
         Try
-            ' Weight is checked before quantity, so only the first invalid field is reported.
+            ' Weight is checked before quantity, then the order number and product code, so only the
+            ' first invalid field is reported.
             If IsNumeric(txtProductWeight.Text) = False Then
                 lblMsg.Text = "Invalid Weight!"
                 MsgBox("Invalid Weight!", MsgBoxStyle.Exclamation, "Product Weight Error")
@@ -231,6 +232,12 @@ Public Class frmDryGoods
                 lblMsg.Text = "Invalid Quantity!"
                 MsgBox("Invalid Quantity!", MsgBoxStyle.Exclamation, "Quantity Error")
                 txtQuantity.Text = "Quantity"
+            ElseIf txtOrderNo.Text = "Order No" Then
+                lblMsg.Text = "Invalid Order No!"
+                MsgBox("Invalid Order No!", MsgBoxStyle.Exclamation, "Order No Error")
+            ElseIf txtProductCode.Text = "Product Code" Then
+                lblMsg.Text = "Invalid Product Code!"
+                MsgBox("Invalid Product Code!", MsgBoxStyle.Exclamation, "Product Code Error")
             Else
                 Dim inout As Boolean
                 ' Only the exact text "IN" counts as inbound. A blank or any other selection is
