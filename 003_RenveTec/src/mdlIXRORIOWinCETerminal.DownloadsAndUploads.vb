@@ -444,6 +444,7 @@ Partial Module mdlIXRORIOWinCETerminal
             dsLocalData.Tables.Add(dsOrdersDetails.Tables(0).Copy)
             dsLocalData.Tables(1).TableName = "OrdersDetails"
 
+            pcswebservice.UploadNewMobileOrders(dsLocalData)
             DelaymSeconds(intmSecWSDelay)
 
             blnError = False

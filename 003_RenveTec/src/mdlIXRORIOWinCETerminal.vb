@@ -415,12 +415,11 @@ Partial Module mdlIXRORIOWinCETerminal
             ws = New IXRORIO.IXRORIOWebServices
             ws.Url = strIXRORIOWebServicesURL
 
-            SQLCEDeleteTableRecords("DryGoods", strConnectionStringCE)
-
             strSQLStatement = "SELECT * " & _
                                 "FROM DryGoods"
             ds = ws.GetDataSet2(strSQLStatement)
             Call DelaymSeconds(intmSecWSDelay)
+            SQLCEDeleteTableRecords("DryGoods", strConnectionStringCE)
             Call InsertDryGoodsToTable(ds)
         Catch ex As Exception
             If ex.Message <> "" Then MessageBox.Show(ex.Message)
@@ -438,8 +437,6 @@ Partial Module mdlIXRORIOWinCETerminal
             ws = New IXRORIO.IXRORIOWebServices
             ws.Url = strIXRORIOWebServicesURL
 
-            SQLCEDeleteTableRecords("Operator", strConnectionStringCE)
-
             strSQLStatement = "SELECT fldOperatorCode, fldOperatorName, " & _
                                 "fldOperatorPassword, fldOperatorMSAGraderCode, " & _
                                 "fldOperatorMaster " & _
@@ -447,6 +444,7 @@ Partial Module mdlIXRORIOWinCETerminal
                                 "WHERE (fldOperatorActive = 1)"
             ds = ws.GetDataSet2(strSQLStatement)
             Call DelaymSeconds(intmSecWSDelay)
+            SQLCEDeleteTableRecords("Operator", strConnectionStringCE)
             Call InsertOperatorsToTable(ds)
         Catch ex As Exception
             If ex.Message <> "" Then MessageBox.Show(ex.Message)
@@ -463,13 +461,12 @@ Partial Module mdlIXRORIOWinCETerminal
             ws = New IXRORIO.IXRORIOWebServices
             ws.Url = strIXRORIOWebServicesURL
 
-            SQLCEDeleteTableRecords("Company", strConnectionStringCE)
-
             strSQLStatement = "SELECT CompanyID, CompanyName " & _
                                 "FROM dbo.Company " & _
                                 "WHERE (CompanyInactive <> 1)"
             ds = ws.GetDataSetSMS(strSQLStatement)
             Call DelaymSeconds(intmSecWSDelay)
+            SQLCEDeleteTableRecords("Company", strConnectionStringCE)
             Call InsertSMSCompaniesToTable(ds)
         Catch ex As Exception
             If ex.Message <> "" Then MessageBox.Show(ex.Message)
@@ -487,13 +484,12 @@ Partial Module mdlIXRORIOWinCETerminal
             ws = New IXRORIO.IXRORIOWebServices
             ws.Url = strIXRORIOWebServicesURL
 
-            SQLCEDeleteTableRecords("ProductType", strConnectionStringCE)
-
             strSQLStatement = "SELECT fldProductTypeID, fldProductTypeDescription " & _
                                 "FROM PRODUCTTYPE " & _
                                 "WHERE (fldProductTypeActive = 1)"
             ds = ws.GetDataSet2(strSQLStatement)
             Call DelaymSeconds(intmSecWSDelay)
+            SQLCEDeleteTableRecords("ProductType", strConnectionStringCE)
             Call InsertProductTypesToTable(ds)
         Catch ex As Exception
             If ex.Message <> "" Then MessageBox.Show(ex.Message)
@@ -511,13 +507,12 @@ Partial Module mdlIXRORIOWinCETerminal
             ws = New IXRORIO.IXRORIOWebServices
             ws.Url = strIXRORIOWebServicesURL
 
-            SQLCEDeleteTableRecords("ProductLocation", strConnectionStringCE)
-
             strSQLStatement = "SELECT fldProductLocationID, fldProductLocationDescription " & _
                                 "FROM ProductLocation " & _
                                 "WHERE (fldProductLocationActive = 1)"
             ds = ws.GetDataSet2(strSQLStatement)
             Call DelaymSeconds(intmSecWSDelay)
+            SQLCEDeleteTableRecords("ProductLocation", strConnectionStringCE)
             Call InsertProductLocationToTable(ds)
         Catch ex As Exception
             If ex.Message <> "" Then MessageBox.Show(ex.Message)
