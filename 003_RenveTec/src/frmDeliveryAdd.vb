@@ -291,7 +291,7 @@ Public Class frmDeliveryAdd
 
             ' Clear blanks txtID and takes the next delivery ID, so later adds start a new delivery.
             lngDeliveryID = GetNextDeliveryID()
-            dtpDate.Text = Format(Date.Now, "dd/MM/yyyy")
+            dtpDate.Value = Date.Today
             txtID.Text = ""
             txtNote.Text = ""
             txtRego.Text = ""

@@ -202,8 +202,7 @@ Public Class KillGradingJobTests
             Using d As New DialogAnswerer(add)
                 v = TestSupport.ShowForm(New frmDeliveryView())
                 TestSupport.Click(v.btnAddNew)
-                ' Mono's date picker reads Clear's dd/MM/yyyy text by month first, so after the 12th it says so.
-                Assert.Equal({"Delivery", "Weight Empty Or Not Numeric."}, d.Texts.Select(Function(t) t.Trim()).Where(Function(t) Not t.Contains("DateTime")).ToArray())
+                Assert.Equal({"Delivery", "Weight Empty Or Not Numeric."}, d.Texts.Select(Function(t) t.Trim()).ToArray())
                 Assert.Equal("XYZ-123", CStr(v.dgData(0, 1)))
                 Assert.Equal("2", CStr(v.dgData(0, 3)))
                 Assert.NotEqual(CStr(v.dgData(0, 0)), CStr(v.dgData(1, 0)))
