@@ -107,9 +107,10 @@ Public Class clsGS1
         strField1 = Mid(strBarcode, 1, 2)
         Select Case strField1
             Case "00"
-                ' SSCC is identified but nothing is consumed, so the value is empty and the string
-                ' keeps its length.
+                ' SSCC is the eighteen digits after the prefix.
                 intGS1Identifier = GS1Identifier.SSCC
+                strBarcodePart = Mid(strBarcode, 3, 18)
+                strBarcode = Replace(strBarcode, strField1 & strBarcodePart, "")
             Case "01"
                 intGS1Identifier = GS1Identifier.GTIN
                 strBarcodePart = Mid(strBarcode, 3, 14)
@@ -195,13 +196,13 @@ Public Class clsGS1
     End Function
 
     ''' <summary>
-    ''' Counts digits after "." in the culture-formatted string. A culture with a comma separator
-    ''' always yields 0. Trailing zeros are lost, so 12.50 counts as 1.
+    ''' Counts digits after "." in the number written in the invariant culture, whatever the
+    ''' device's culture. Trailing zeros are lost, so 12.50 counts as 1.
     ''' </summary>
     Friend Shared Function NumberOfDecimalPlaces(ByVal decNumber As Double) As Integer
         Dim strNumber As String, intPlace As Integer
         Dim strDummy As String
-        strNumber = decNumber.ToString
+        strNumber = decNumber.ToString(Globalization.CultureInfo.InvariantCulture)
         intPlace = strNumber.IndexOf(".")
         If intPlace = -1 Then
             ' no decimal point found
@@ -226,21 +227,21 @@ Public Class clsGS1
                 strWeightPrefix = "3101"
                 ' A whole weight is encoded with one decimal. For example 12 becomes "12.0", then
                 ' "120", then "3101000120".
-                strWeightPrefix = strWeightPrefix & Microsoft.VisualBasic.Right("000000" & Replace(dblValue & ".0", ".", ""), 6)
+                strWeightPrefix = strWeightPrefix & Microsoft.VisualBasic.Right("000000" & Replace(dblValue.ToString(Globalization.CultureInfo.InvariantCulture) & ".0", ".", ""), 6)
             Case 1
                 strWeightPrefix = "3101"
-                strWeightPrefix = strWeightPrefix & Microsoft.VisualBasic.Right("000000" & Replace(dblValue, ".", ""), 6)
+                strWeightPrefix = strWeightPrefix & Microsoft.VisualBasic.Right("000000" & Replace(dblValue.ToString(Globalization.CultureInfo.InvariantCulture), ".", ""), 6)
             Case 2
                 strWeightPrefix = "3102"
                 ' For example 1.25 becomes "3102000125". Right keeps only the last six digits.
                 ' More than four decimals matches no case and leaves the weight element empty.
-                strWeightPrefix = strWeightPrefix & Microsoft.VisualBasic.Right("000000" & Replace(dblValue, ".", ""), 6)
+                strWeightPrefix = strWeightPrefix & Microsoft.VisualBasic.Right("000000" & Replace(dblValue.ToString(Globalization.CultureInfo.InvariantCulture), ".", ""), 6)
             Case 3
                 strWeightPrefix = "3103"
-                strWeightPrefix = strWeightPrefix & Microsoft.VisualBasic.Right("000000" & Replace(dblValue, ".", ""), 6)
+                strWeightPrefix = strWeightPrefix & Microsoft.VisualBasic.Right("000000" & Replace(dblValue.ToString(Globalization.CultureInfo.InvariantCulture), ".", ""), 6)
             Case 4
                 strWeightPrefix = "3104"
-                strWeightPrefix = strWeightPrefix & Microsoft.VisualBasic.Right("000000" & Replace(dblValue, ".", ""), 6)
+                strWeightPrefix = strWeightPrefix & Microsoft.VisualBasic.Right("000000" & Replace(dblValue.ToString(Globalization.CultureInfo.InvariantCulture), ".", ""), 6)
         End Select
 
         strDate = GetDate(strBarcodeScanned, strDatePrefix)

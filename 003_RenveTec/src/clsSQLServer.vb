@@ -481,29 +481,26 @@ Public Class clsSQLServer
 
     ''' <summary>
     ''' Sends the scanned stocktake (local ScannedRecords) to the server's StockTake table, an alternate
-    ''' barcode replaced by its product's own, then clears ScannedRecords. On an error the scans stay.
+    ''' barcode replaced by its product's own, then clears ScannedRecords. On an error the scans stay
+    ''' and the error goes to the caller.
     ''' </summary>
     Public Shared Sub UploadStockTake()
-        Try
-            Dim dt As DataTable
-            Using cn As New SqlCeConnection(strConnectionStringCE)
-                cn.Open()
-                dt = LocalTable(cn, "SELECT fldBarcodeScanned, fldQTY, fldLocationID FROM ScannedRecords")
-            End Using
-            Using sq As New SqlConnection(strConnectionStringSQL_IXRORIO)
-                sq.Open()
-                For Each dr As DataRow In dt.Rows
-                    Dim strBarcode As String = CStr(dr("fldBarcodeScanned"))
-                    Dim strGTIN As String = clsGS1.GetBarcodeSection(strBarcode, clsGS1.GS1Identifier.GTIN)
-                    Dim strAlt As String = clsCEProducts.CheckAltBarcode(strGTIN)
-                    If Not String.IsNullOrEmpty(strAlt) Then strBarcode = Replace(strBarcode, strGTIN, strAlt)
-                    clsSQLStocktake.Insert(sq, "", "", 1D, CInt(dr("fldQTY")), "", strBarcode, "", #1/1/2000#, 1L, Nothing, Nothing, Nothing, Nothing, Nothing, Now, Nothing, CLng(dr("fldLocationID")))
-                Next
-            End Using
-            SQLCEDeleteTableRecords("ScannedRecords", strConnectionStringCE)
-        Catch ex As Exception
-            If ex.Message <> "" Then MessageBox.Show(ex.Message)
-        End Try
+        Dim dt As DataTable
+        Using cn As New SqlCeConnection(strConnectionStringCE)
+            cn.Open()
+            dt = LocalTable(cn, "SELECT fldBarcodeScanned, fldQTY, fldLocationID FROM ScannedRecords")
+        End Using
+        Using sq As New SqlConnection(strConnectionStringSQL_IXRORIO)
+            sq.Open()
+            For Each dr As DataRow In dt.Rows
+                Dim strBarcode As String = CStr(dr("fldBarcodeScanned"))
+                Dim strGTIN As String = clsGS1.GetBarcodeSection(strBarcode, clsGS1.GS1Identifier.GTIN)
+                Dim strAlt As String = clsCEProducts.CheckAltBarcode(strGTIN)
+                If Not String.IsNullOrEmpty(strAlt) Then strBarcode = Replace(strBarcode, strGTIN, strAlt)
+                clsSQLStocktake.Insert(sq, "", "", 1D, CInt(dr("fldQTY")), "", strBarcode, "", #1/1/2000#, 1L, Nothing, Nothing, Nothing, Nothing, Nothing, Now, Nothing, CLng(dr("fldLocationID")))
+            Next
+        End Using
+        SQLCEDeleteTableRecords("ScannedRecords", strConnectionStringCE)
     End Sub
 
 #End Region

@@ -124,11 +124,16 @@ Public Class frmGoodsDespatched
         Dim sbSQL As String
 
         sbSQL = "UPDATE Orders SET OrderLocked = " & 0 & ", OrderLockDateTime = GETDATE()" & " WHERE OrderID = " & lngSelectedOrderID
-        Dim ws As New IXRORIO.IXRORIOWebServices
-        ws.Url = strIXRORIOWebServicesURL
-        ws.ExecuteSQLStatementSMS(sbSQL)
+        Try
+            Dim ws As New IXRORIO.IXRORIOWebServices
+            ws.Url = strIXRORIOWebServicesURL
+            ws.ExecuteSQLStatementSMS(sbSQL)
 
-        Me.Close()
+            Me.Close()
+        Catch ex As Exception
+            ' The screen stays, so Close can unlock the order once the service answers.
+            If ex.Message <> "" Then MessageBox.Show(ex.Message)
+        End Try
 
     End Sub
 
@@ -315,9 +320,13 @@ Public Class frmGoodsDespatched
             Dim sbSQL As String
 
             sbSQL = "UPDATE Orders SET OrderLocked = " & 0 & ", OrderLockDateTime = GETDATE()" & " WHERE OrderID = " & lngSelectedOrderID
-            Dim ws As New IXRORIO.IXRORIOWebServices
-            ws.Url = strIXRORIOWebServicesURL
-            ws.ExecuteSQLStatementSMS(sbSQL)
+            Try
+                Dim ws As New IXRORIO.IXRORIOWebServices
+                ws.Url = strIXRORIOWebServicesURL
+                ws.ExecuteSQLStatementSMS(sbSQL)
+            Catch ex As Exception
+                If ex.Message <> "" Then MessageBox.Show(ex.Message)
+            End Try
             btnUploadOrder.Enabled = True
             EnableControls()
             Me.Close()

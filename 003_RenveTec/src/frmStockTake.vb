@@ -163,16 +163,19 @@ Public Class frmStockTake
                     Else
                         MsgBox("You must upload data before you can start stock take", MsgBoxStyle.Exclamation, "Upload Required")
                         RefreshDataGrid()
+                        ' The screen stays idle, with Upload available.
+                        Exit Sub
                     End If
                     lblMsg.Text = "New Stock Take"
 
                 Case MsgBoxResult.No
+                    m_sdScanner.Enabled = True
                     lblMsg.Text = "Ready to continue scan!"
             End Select
 
             RefreshDataGrid()
-            ' Runs after every answer, including the upload-required branch. Start is enabled
-            ' whenever it can be clicked, so this always switches the screen to counting mode.
+            ' Runs after every answer but the upload-required branch. Start is enabled whenever it
+            ' can be clicked, so this always switches the screen to counting mode.
             ChangeButtonStatus()
 
         Catch ex As Exception
@@ -310,8 +313,8 @@ Public Class frmStockTake
     End Sub
 
     ''' <summary>
-    ''' There is no Try here. If UploadStockTake throws, the reset and re-enable below are skipped,
-    ''' Upload, Start and End stay disabled, and the exception leaves the handler.
+    ''' If UploadStockTake throws, the error is shown and the counts stay, and the buttons are
+    ''' enabled again as after an upload.
     ''' </summary>
     Private Sub btnUpload_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUpload.Click
         If MessageBox.Show("Are you sure you want to Upload Stock Take?", "Upload Stock Take", MessageBoxButtons.OKCancel, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.OK Then
@@ -323,13 +326,20 @@ Public Class frmStockTake
             btnStart.Enabled = False
             btnEnd.Enabled = False
 
-            clsSQLServer.UploadStockTake()
+            Try
+                clsSQLServer.UploadStockTake()
 
-            ' Counts are reset only after the upload returns.
-            ResetProductsCount()
-            RefreshDataGrid()
+                ' Counts are reset only after the upload returns.
+                ResetProductsCount()
+                RefreshDataGrid()
 
-            lblMsg.Text = "Uploading Completed"
+                lblMsg.Text = "Uploading Completed"
+            Catch ex As Exception
+                lblMsg.Text = ""
+                If ex.Message <> "" Then
+                    MessageBox.Show(ex.Message)
+                End If
+            End Try
 
             ' Leaves the screen in idle mode with Upload still available, matching what
             ' ChangeButtonStatus sets for these three buttons.
@@ -608,7 +618,7 @@ Public Class frmStockTake
 
                         If CheckEAN128BarcodeValid(strCode) = True Then
                             txtProductCode.Text = CLng(Mid(strCode, 4, 12))
-                            txtProductWeight.Text = CSng(Mid(strCode, 21, 6)) / 1000
+                            txtProductWeight.Text = CSng(Mid(strCode, 21, 6)) / If(Mid(strCode, 17, 4) = "3102", 100, 1000)
 
                             strNewBarcode = MergeToEANBarcode36(txtProductCode.Text, txtProductWeight.Text, Format(DateTime.Now, "HHmmssff"))
                             If CheckDuplicatetReadStockTakeOrPick(strNewBarcode) = False Then
@@ -1410,14 +1420,14 @@ Public Class frmStockTake
 
                     ' Twenty-six characters means AI 01 with a fourteen-digit GTIN, then a
                     ' four-digit weight AI and six digits. Characters 4-15 drop the indicator and
-                    ' check digits. The weight is always divided by 1000, whatever the AI.
+                    ' check digits. The weight is divided by 100 under AI 3102 and by 1000 otherwise.
                     ' Example: 01 00012345678905 3103 001250 gives code 1234567890 and weight
                     ' 1.25.
                     Case 26
 
                         If CheckEAN128BarcodeValid(strCode) = True Then
                             txtProductCode.Text = CLng(Mid(strCode, 4, 12))
-                            txtProductWeight.Text = CSng(Mid(strCode, 21, 6)) / 1000
+                            txtProductWeight.Text = CSng(Mid(strCode, 21, 6)) / If(Mid(strCode, 17, 4) = "3102", 100, 1000)
 
                             ' The HHmmssff stamp makes each merged barcode distinct to the
                             ' hundredth of a second, so the duplicate check compares a string that

@@ -134,7 +134,7 @@ Public Class OrderDespatchJobTests
     End Sub
 
     ''' <summary>
-    ''' Search pending orders by date, run and location; Pick refuses a locked order; then labels,
+    ''' Search pending orders by date, run and location; Pick refuses a locked order; Close with the service down keeps the screen; then labels,
     ''' a carton, a weight-only label, a replacement, a product not available and the carton count
     ''' go up to the SMS order lines, GoodsDespatched(Details) and the order, which ends unlocked.
     ''' </summary>
@@ -155,7 +155,7 @@ Public Class OrderDespatchJobTests
                                             DirectCast(c, frmGoodsDespatchedCounts).btnOK.PerformClick()
                                         End Sub
         Try
-            Using d As New DialogAnswerer(DialogResult.OK, DialogResult.OK, DialogResult.OK, counts, DialogResult.Yes)
+            Using d As New DialogAnswerer(DialogResult.OK, DialogResult.OK, DialogResult.OK, DialogResult.OK, counts, DialogResult.Yes)
                 sel = TestSupport.ShowForm(New frmGoodsDespatchSelectOrder())
                 sel.dtpDate.Value = New Date(2031, 3, 4)
                 sel.cmbRun.Text = "2"
@@ -168,6 +168,16 @@ Public Class OrderDespatchJobTests
                 TestSupport.Click(sel.btnPick)
                 f = Application.OpenForms.OfType(Of frmGoodsDespatched)().Single()
                 Assert.Equal(3, LocalDespatchLines().Count)
+                ' Close while the web service is unreachable: told, and the screen stays to close again.
+                Dim url As String = mdlRenveTec.strIXRORIOWebServicesURL
+                mdlRenveTec.strIXRORIOWebServicesURL = "http://127.0.0.1:1/IXRORIOWebServices.asmx"
+                Try
+                    TestSupport.Click(f.btnClose)
+                Finally
+                    mdlRenveTec.strIXRORIOWebServicesURL = url
+                End Try
+                Assert.Equal(2, d.Texts.Count)
+                Assert.False(f.IsDisposed)
 
                 For Each scan As String In {Label("931234500010", 1250, 93701), Label("931234500010", 1310, 93702), "931234500034"}
                     StandInScanInput.Submit(scan)
@@ -187,7 +197,7 @@ Public Class OrderDespatchJobTests
                 TestSupport.Click(f.btnNA)
                 TestSupport.Click(f.btnUploadOrder)
                 Assert.True(TestSupport.PumpUntil(Function() f.IsDisposed, 10000), d.ToString())
-                Assert.Equal({"Order locked by another user, Please try again later.", "Are you sure you want to advise current product not available?",
+                Assert.Equal({"Order locked by another user, Please try again later.", d.Texts(1), "Are you sure you want to advise current product not available?",
                               "Are you sure you want to Upload Goods Despatched?", "Despatch Count", "Is the Order Picking Completed ?"}, d.Texts.ToArray())
             End Using
             Dim lines = TestSupport.ServerRows("SMS", "SELECT ProductID, ItemQuantity, OrderItemWeight, OrderItemQuantity, ProductPick, OrderItemNote FROM OrdersDetails WHERE OrderID = 93701 ORDER BY ProductID")

@@ -118,7 +118,8 @@ Public Class ReceivingStocktakeJobTests
     ''' <summary>
     ''' Start, scans (one counted through the keypad with Prompt ticked, a label so counted once and
     ''' one not at all when the keypad is closed, one unknown), a pallet label
-    ''' that brings in the pallet's items, End, Upload: the scans reach the server's StockTake.
+    ''' that brings in the pallet's items, End, Start (refused, then No to count on), an upload the
+    ''' server never gets, Upload: the scans reach the server's StockTake.
     ''' </summary>
     <Fact>
     Public Sub StocktakeCountsScansAndPalletsAndUploadsThem()
@@ -164,15 +165,38 @@ Public Class ReceivingStocktakeJobTests
             Dim counted As DataTable = TestSupport.LocalRows("SELECT ProductCode, Quantity FROM Products WHERE Quantity > 0 ORDER BY ProductCode")
             Assert.Equal({"1001:4", "1002:25", "1003:3"}, counted.Rows.Cast(Of DataRow)().Select(Function(r) r(0).ToString() & ":" & CInt(r(1))).ToArray())
             TestSupport.Click(f.btnEnd)
+            ' A new count with scans not uploaded is refused, and the screen stays idle with Upload on;
+            ' No carries on counting, with the scanner on.
+            Using d As New DialogAnswerer(DialogResult.Yes, DialogResult.OK, DialogResult.No)
+                TestSupport.Click(f.btnStart)
+                Assert.Equal("You must upload data before you can start stock take", d.Texts.Last())
+                Assert.True(f.btnUpload.Enabled AndAlso f.btnStart.Enabled)
+                TestSupport.Click(f.btnStart)
+            End Using
+            StandInScanInput.Submit("9312345000104")
+            Assert.True(TestSupport.PumpUntil(Function() CInt(TestSupport.LocalRows("SELECT Quantity FROM Products WHERE ProductCode = '1001'").Rows(0)(0)) = 5))
+            TestSupport.Click(f.btnEnd)
+            ' An upload that cannot reach the server keeps the counts and the scans.
+            Dim server As String = mdlRenveTec.strConnectionStringSQL_IXRORIO
+            mdlRenveTec.strConnectionStringSQL_IXRORIO = "Data Source=127.0.0.1,1; User ID=sa; Password=x; Connection Timeout=5;"
+            Using d As New DialogAnswerer(DialogResult.OK)
+                TestSupport.Click(f.btnUpload)
+                Assert.Equal(2, d.Texts.Count)
+            End Using
+            mdlRenveTec.strConnectionStringSQL_IXRORIO = server
+            Assert.True(f.btnUpload.Enabled AndAlso f.btnStart.Enabled)
+            Assert.Equal("", f.lblMsg.Text)
+            Assert.Equal(6, TestSupport.LocalRows("SELECT * FROM ScannedRecords").Rows.Count)
+            Assert.Equal(5, CInt(TestSupport.LocalRows("SELECT Quantity FROM Products WHERE ProductCode = '1001'").Rows(0)(0)))
             Using d As New DialogAnswerer(DialogResult.OK)
                 TestSupport.Click(f.btnUpload)
                 Assert.Equal("Uploading Completed", f.lblMsg.Text)
             End Using
 
             Dim rows As DataTable = TestSupport.ServerRows("IXRORIO", "SELECT fldStockTakeProductBarCode, fldStockTakeProductQty, fldStockTakeLocationID FROM STOCKTAKE WHERE fldStockTakeID > @p0 ORDER BY fldStockTakeID", lastId)
-            Assert.Equal(5, rows.Rows.Count)
+            Assert.Equal(6, rows.Rows.Count)
             Assert.All(rows.Rows.Cast(Of DataRow)(), Sub(r) Assert.Equal(1, CInt(r(2))))
-            Assert.Equal(31, rows.Rows.Cast(Of DataRow)().Sum(Function(r) CInt(r(1))))
+            Assert.Equal(32, rows.Rows.Cast(Of DataRow)().Sum(Function(r) CInt(r(1))))
             Assert.Equal("931234500027", rows.Rows(2)(0))
             Assert.Equal("00093123450000000013", rows.Rows(4)(0))
             Assert.Empty(TestSupport.LocalRows("SELECT * FROM ScannedRecords").Rows)
