@@ -221,27 +221,29 @@ Public Class clsGS1
 
         strGTinCode = GetGTinCode(strBarcodeScanned, blnIsVariableWeight, 12)
         dblValue = GetWeight(strBarcodeScanned)
+        ' The weight's digits are written with a "." whatever the device's culture.
+        strWeight = dblValue.ToString(Globalization.CultureInfo.InvariantCulture)
 
         Select Case NumberOfDecimalPlaces(System.Convert.ToDouble(dblValue))
             Case 0
                 strWeightPrefix = "3101"
                 ' A whole weight is encoded with one decimal. For example 12 becomes "12.0", then
                 ' "120", then "3101000120".
-                strWeightPrefix = strWeightPrefix & Microsoft.VisualBasic.Right("000000" & Replace(dblValue.ToString(Globalization.CultureInfo.InvariantCulture) & ".0", ".", ""), 6)
+                strWeightPrefix = strWeightPrefix & Microsoft.VisualBasic.Right("000000" & Replace(strWeight & ".0", ".", ""), 6)
             Case 1
                 strWeightPrefix = "3101"
-                strWeightPrefix = strWeightPrefix & Microsoft.VisualBasic.Right("000000" & Replace(dblValue.ToString(Globalization.CultureInfo.InvariantCulture), ".", ""), 6)
+                strWeightPrefix = strWeightPrefix & Microsoft.VisualBasic.Right("000000" & Replace(strWeight, ".", ""), 6)
             Case 2
                 strWeightPrefix = "3102"
                 ' For example 1.25 becomes "3102000125". Right keeps only the last six digits.
                 ' More than four decimals matches no case and leaves the weight element empty.
-                strWeightPrefix = strWeightPrefix & Microsoft.VisualBasic.Right("000000" & Replace(dblValue.ToString(Globalization.CultureInfo.InvariantCulture), ".", ""), 6)
+                strWeightPrefix = strWeightPrefix & Microsoft.VisualBasic.Right("000000" & Replace(strWeight, ".", ""), 6)
             Case 3
                 strWeightPrefix = "3103"
-                strWeightPrefix = strWeightPrefix & Microsoft.VisualBasic.Right("000000" & Replace(dblValue.ToString(Globalization.CultureInfo.InvariantCulture), ".", ""), 6)
+                strWeightPrefix = strWeightPrefix & Microsoft.VisualBasic.Right("000000" & Replace(strWeight, ".", ""), 6)
             Case 4
                 strWeightPrefix = "3104"
-                strWeightPrefix = strWeightPrefix & Microsoft.VisualBasic.Right("000000" & Replace(dblValue.ToString(Globalization.CultureInfo.InvariantCulture), ".", ""), 6)
+                strWeightPrefix = strWeightPrefix & Microsoft.VisualBasic.Right("000000" & Replace(strWeight, ".", ""), 6)
         End Select
 
         strDate = GetDate(strBarcodeScanned, strDatePrefix)
